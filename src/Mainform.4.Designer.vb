@@ -1,0 +1,57 @@
+Partial Class Mainform
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Btn_pmm3 As Button
+    Friend WithEvents btn_mmm3 As Button
+    Friend WithEvents Btn_mhh3 As Button
+    Friend WithEvents btn_smmm3 As Button
+    Friend WithEvents btn_smhh3 As Button
+    Friend WithEvents btn_sphh3 As Button
+    Friend WithEvents btn_spmm3 As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents btn_smmm1 As Button
+    Friend WithEvents btn_smhh1 As Button
+    Friend WithEvents btn_sphh1 As Button
+    Friend WithEvents btn_spmm1 As Button
+    Friend WithEvents btn_mmm1 As Button
+    Friend WithEvents btn_mhh1 As Button
+    Friend WithEvents btn_phh1 As Button
+    Friend WithEvents btn_pmm1 As Button
+    Friend WithEvents btn_smd1 As Button
+    Friend WithEvents btn_spd1 As Button
+    Friend WithEvents btn_startdate01 As Button
+    Friend WithEvents btn_spm1 As Button
+    Friend WithEvents btn_smm1 As Button
+    Friend WithEvents btn_md1 As Button
+    Friend WithEvents btn_pd1 As Button
+    Friend WithEvents btn_enddate01 As Button
+    Friend WithEvents btn_pm1 As Button
+    Friend WithEvents Label12 As Label
+    Friend WithEvents btn_esttime01 As Button
+    Friend WithEvents btn_mm1 As Button
+    Friend WithEvents Label14 As Label
+    Friend WithEvents btn_interval01 As Button
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents btn_smmm2 As Button
+    Friend WithEvents btn_smhh2 As Button
+    Friend WithEvents btn_sphh2 As Button
+    Friend WithEvents btn_spmm2 As Button
+    Friend WithEvents btn_mmm2 As Button
+    Friend WithEvents btn_mhh2 As Button
+    Friend WithEvents btn_phh2 As Button
+    Friend WithEvents btn_pmm2 As Button
+    Friend WithEvents btn_smd2 As Button
+    Friend WithEvents btn_spd2 As Button
+    Friend WithEvents btn_startdate02 As Button
+    Friend WithEvents btn_spm2 As Button
+    Friend WithEvents btn_smm2 As Button
+    Friend WithEvents btn_md2 As Button
+    Friend WithEvents btn_pd2 As Button
+    Friend WithEvents btn_enddate02 As Button
+    Friend WithEvents btn_pm2 As Button
+    Friend WithEvents Label16 As Label
+    Friend WithEvents btn_esttime02 As Button
+    Friend WithEvents btn_mm2 As Button
+End Class
