@@ -400,7 +400,7 @@ Module DCprocessing
     ''' <summary>
     ''' Returns an nr by nc matrix of scaled samples, or Nothing when the file does not exist.
     ''' </summary>
-    Private Function readBinaryFile(ByVal fileName As String, ByVal nr As Integer, ByVal nc As Integer, ByVal vcon() As Double) As Single(,)
+    Private Function readBinaryFile(ByVal fileName As String, ByVal nr As Integer, ByVal nc As Integer, ByVal vcon() As Single) As Single(,)
         Dim BinList() As Integer
         Dim M(nr - 1, nc - 1) As Single
         If IO.File.Exists(fileName) Then

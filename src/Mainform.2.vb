@@ -444,9 +444,7 @@ Partial Public Class Mainform
 
     Private WithEvents mtext As TimerState
 
-    Const WM_VSCROLL = &H115
     Const SB_BOTTOM = 7
-    Private Declare Auto Function SendMessage Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Sub ScrollUpOneLine(ByRef RTB As RichTextBox)
         ' wParam 0 is SB_LINEUP, so this scrolls up one line; SB_BOTTOM is not used here.
         SendMessage(RTB.Handle, WM_VSCROLL, 0, 0)

@@ -16,7 +16,7 @@ Partial Public Class Mainform : Inherits Form
     ''' Tuple items are read-only, so changing the time, number or text of an entry means replacing
     ''' the whole tuple in the list.
     ''' </summary>
-    Public mergedJST As List(Of Tuple(Of Date, Integer, String))
+    Public mergedJST As New List(Of Tuple(Of Date, Integer, String))
     Public CurrentJobIndex As Integer
     Private shouldPause As Boolean
     Private testELADC As Boolean
@@ -35,15 +35,12 @@ Partial Public Class Mainform : Inherits Form
     Private Jobs As JobSchedule       '仮
 #End Region
 
-    Public _basicsetting As BasicSetting
+    Public _basicsetting As New BasicSetting("127.0.0.1", 5001, "127.0.0.1", 5000)
     Public curDatafile, curJson As String
     Public Dirstruct As DirStructure
-    Public IPwatcher As FileSystemWatcher
     Public preDatafile As String
     Public SB As switchBox
     Public SPwatcher As FileSystemWatcher
-    Public TESTADCwatcher As FileSystemWatcher
-    Public TESTElwatcher As FileSystemWatcher
     Private Const SB_LINEUP As Integer = 0
     ''' <summary>
     ''' Win32 WM_VSCROLL (0x115); sent with SB_LINEUP as wParam it scrolls the target window up by
@@ -54,14 +51,14 @@ Partial Public Class Mainform : Inherits Form
     ''' Dictionary keys compare case-sensitively by default, and Add throws on a duplicate key, so
     ''' each control may be registered under one exact name only once.
     ''' </summary>
-    Private bDict As Dictionary(Of String, Control)
+    Private bDict As New Dictionary(Of String, Control)
     Private CM As colorMap
-    Private cP As commonParam
-    Private DCwork As measureTask
+    Private cP As New commonParam
+    Private DCwork As New measureTask("DC")
     Private FormOpened As Boolean
     Private incVal As Integer
-    Private IPwork As measureTask
-    Private SubJobs As SubJobList
+    Private IPwork As New measureTask("IP")
+    Private SubJobs As New SubJobList
     Private SubJobs_TestEl As SubJobList
     Private fnjson As String
     Private previouslySelectedItem As Object
@@ -76,18 +73,18 @@ Partial Public Class Mainform : Inherits Form
     ''' </summary>
     Private SBgroup() As Integer
     Private SentMsg() As Byte
-    Private SPwork As measureTask
+    Private SPwork As New measureTask("SP")
     ''' <summary>
     ''' Same key rules as bDict: Add with an existing task name throws, while the indexer setter
     ''' silently replaces the stored task.
     ''' </summary>
-    Private taskDict As Dictionary(Of String, measureTask)
+    Private taskDict As New Dictionary(Of String, measureTask)
     ''' <summary>
     ''' SyncLock locks the object this field refers to, not the field, so it must be assigned before
     ''' the first SyncLock and never replaced while any thread might hold or wait on the old
     ''' instance; SyncLock on Nothing throws.
     ''' </summary>
-    Private thisLock As Object
+    Private thisLock As New Object
     Private thListener As Thread
     Private thListenerStatus As Boolean
     ''' <summary>
