@@ -1,0 +1,81 @@
+Imports Newtonsoft.Json.Linq
+
+' One main form serves all tests, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's main form as the program does: the default instance, shown so that Load
+''' runs. Its home folder is tests/cRho, taken from the runner's path like cRho/bin.
+''' </summary>
+Public Module Station
+    Public ReadOnly Property Home As String
+        Get
+            Dim exe = AppDomain.CurrentDomain.BaseDirectory
+            Return exe.Substring(0, exe.LastIndexOf("bin"))
+        End Get
+    End Property
+
+    ''' <summary>Starts the program on an empty home folder.</summary>
+    Public Function Fresh() As Global.cRho.Mainform
+        Close()
+        For Each d In Directory.GetDirectories(Home).Where(Function(x) Not x.EndsWith("bin"))
+            Directory.Delete(d, True)
+        Next
+        Return Open()
+    End Function
+
+    Public Function Open() As Global.cRho.Mainform
+        Dim f = Global.cRho.My.MyProject.Forms.Mainform
+        If Not f.Visible Then
+            f.Show()
+            Pump()
+        End If
+        Return f
+    End Function
+
+    ''' <summary>Closes the form and opens a new one, as a restart of the program.</summary>
+    Public Function Restart() As Global.cRho.Mainform
+        Close()
+        Return Open()
+    End Function
+
+    Private Sub Close()
+        Dim f = Global.cRho.My.MyProject.Forms.Mainform
+        f.Close()
+        Global.cRho.My.MyProject.Forms.Mainform = Nothing
+        Pump()
+    End Sub
+
+    Public Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>Clicks a button and answers the message boxes it shows with answer.</summary>
+    Public Sub Click(b As Button, Optional answer As DialogResult = DialogResult.OK)
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each o As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If o.Modal Then
+                                       o.DialogResult = answer
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        ' A button clicks only while its tab page is shown.
+        Dim c As Control = b
+        While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = c
+            c = c.Parent
+        End While
+        Pump()
+        b.PerformClick()
+        t.Stop()
+        Pump()
+    End Sub
+
+    Public Function Json(name As String) As JObject
+        Return JObject.Parse(File.ReadAllText(Path.Combine(Home, "JSON", name)))
+    End Function
+End Module
