@@ -172,7 +172,7 @@ Partial Public Class Mainform
     Private Function IsInternetAvailable() As Boolean
         Try
             Dim ping As New System.Net.NetworkInformation.Ping()
-            Dim pingResult = ping.Send("8.8.8.8") ' (Google DNS)
+            Dim pingResult = ping.Send(_basicsetting.PingAddress)
             Return pingResult.Status = System.Net.NetworkInformation.IPStatus.Success
         Catch
             Return False

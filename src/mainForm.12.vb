@@ -93,6 +93,7 @@ Partial Public Class Mainform
         Dim ServerAccount As String
         Dim ServerPort As Integer
         Dim ServerChkInt As Integer
+        Dim PingAddress As String
         Dim SystemList As List(Of String)
         ''' <summary>
         ''' Only this constructor fills in the defaults; a BasicSetting declared without New leaves
@@ -134,6 +135,7 @@ Partial Public Class Mainform
             ServerAddr = "0.0.0.0"
             ServerPort = 0
             ServerChkInt = 0
+            PingAddress = "8.8.8.8"
             ' The list always starts with the local System_id, so it is never empty after this
             ' constructor.
             SystemList = New List(Of String)
