@@ -83,6 +83,8 @@ Partial Class Mainform
         If PredefinedValues.Simul Then
             Call run_simul("TEST")
         Else
+            ' The ADC test runs the sub-jobs of the Schedule tab.
+            SubJobs_TestEl = SubJobs
             Btn_MeasureOnce_Click(sender, e)
             TabControl.SelectedTab = TabControl.TabPages(0)
         End If

@@ -23,7 +23,6 @@ Public Class Controller
     Public Setting As JObject
     ReadOnly udp As UdpClient
     Dim cancel As Boolean
-    Dim lastBase As New Dictionary(Of String, String)
 
     Public Sub New(homeDir As String)
         home = homeDir
@@ -63,26 +62,28 @@ Public Class Controller
         Console.WriteLine("sent " & msg)
     End Sub
 
-    ''' <summary>The control parameters of the job: the tests take the file whose name base changed.</summary>
-    Function ControlParameter(job As String) As JObject
-        Setting = JObject.Parse(File.ReadAllText(Path.Combine(home, "JSON", "Basic.json")))
+    ''' <summary>
+    ''' The control parameters of the job. The program rewrites both files on every save; a test
+    ''' takes the one with the newest name base (type, slot time, sub-job) not yet measured.
+    ''' </summary>
+    Function ControlParameter(job As String, folder As String) As JObject
         Dim files As New Dictionary(Of String, JObject)
         For Each kind In {"DC", "IP"}
             files(kind) = JObject.Parse(File.ReadAllText(Path.Combine(home, "JSON", kind & "control.json")))
         Next
-        Dim pick = If(job = "IP", "IP", "DC")
-        If job.StartsWith("TEST") AndAlso lastBase.ContainsKey("IP") AndAlso CStr(files("IP")("FileNameBase")) <> lastBase("IP") Then pick = "IP"
-        For Each kind In files.Keys
-            lastBase(kind) = CStr(files(kind)("FileNameBase"))
-        Next
-        Return files(pick)
+        If Not job.StartsWith("TEST") Then Return files(job)
+        Dim fresh = files.Where(Function(f) (CStr(f.Value("FileNameBase")) & "").Length > 2 AndAlso
+                                    Not File.Exists(Path.Combine(folder, CStr(f.Value("FileNameBase")) & ".json"))).
+                          OrderByDescending(Function(f) CStr(f.Value("FileNameBase")).Substring(2)).ToList()
+        Return If(fresh.Count > 0, fresh(0).Value, files("DC"))
     End Function
 
     Sub Measure(job As String)
         cancel = False
-        Dim p = ControlParameter(job)
+        Setting = JObject.Parse(File.ReadAllText(Path.Combine(home, "JSON", "Basic.json")))
         Dim folder = Path.Combine(home, CStr(Setting("System_id")), "Data" & job.Replace("TESTEL", "TestEl").Replace("TESTADC", "TestADC"))
         Directory.CreateDirectory(folder)
+        Dim p = ControlParameter(job, folder)
         Dim name = CStr(p("FileNameBase"))
         File.WriteAllText(Path.Combine(folder, name & ".json"), p.ToString())
         Thread.Sleep(500)
@@ -130,7 +131,8 @@ Public Class Controller
                     End If
                 Next
         End Select
-        Dim sign = If(job = "IP", {1, -1, 1, -1}, {1, -1, -1, 1})
+        ' The polarity sequence of the periods follows the task type, tests included.
+        Dim sign = If(CStr(p("TaskType")) = "IP", {1, -1, 1, -1}, {1, -1, -1, 1})
         ' The file is written in one piece, so the program never reads it half written.
         Dim buffer As New MemoryStream()
         Using w As New BinaryWriter(buffer)
