@@ -75,6 +75,24 @@ Public Module Station
         Pump()
     End Sub
 
+    ''' <summary>Starts the controller stand-in on its own thread; Stop ends it.</summary>
+    Public Function StartController() As Global.controller.Controller
+        Dim c As New Global.controller.Controller(Home)
+        Dim t As New Threading.Thread(AddressOf c.Listen) With {.IsBackground = True}
+        t.Start()
+        Return c
+    End Function
+
+    ''' <summary>Lets the form run until done holds or the seconds run out.</summary>
+    Public Function WaitFor(done As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until = Date.Now.AddSeconds(seconds)
+        While Not done() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return done()
+    End Function
+
     Public Function Json(name As String) As JObject
         Return JObject.Parse(File.ReadAllText(Path.Combine(Home, "JSON", name)))
     End Function
