@@ -36,7 +36,49 @@ Public Class MeasureTests
         For Each ext In {".apr", ".apv", ".aprj", ".d60"}
             Assert.Single(Directory.GetFiles(processed, "*" & ext))
         Next
+
+        ' DataView: the pseudo-section, zoom, colour scale and ReCal App Rho
+        Dim cm = Station.Part(Of Global.cRho.colorMap)(f, "CM")
+        f.TabControl.SelectedTab = cm.tabPage
+        cm.fileListBox_.SelectedIndex = 0
+        Station.Pump()
+        Assert.True(ColouredPixels(cm.pictureBox) > 1000)
+        Dim width = cm.pictureBox.Width
+        Station.Click(Station.Part(Of Button)(cm, "pP"))
+        Assert.True(cm.pictureBox.Width > width)
+        Station.Click(Station.Part(Of Button)(cm, "btn_appRMinDec"))
+        Assert.Equal("50", cm.tb_rhomin.Text)
+        Dim aprj = Directory.GetFiles(processed, "*.aprj")(0)
+        File.Delete(aprj)
+        Station.Click(Station.Part(Of Button)(cm, "ReCalApp"))
+        Assert.True(File.Exists(aprj))
+
+        ' View T.S.: one transmission a command, stepping with + and -
+        f.TabControl.SelectedTab = f.ViewTS.tabPage
+        f.ViewTS.rb_viewDCIP.Checked = True
+        f.ViewTS.rb_viewDC.Checked = True
+        f.ViewTS.fileListBox.SelectedIndex = 0
+        Station.Pump()
+        Dim label = Station.Part(Of Label)(f.ViewTS, "labCmd")
+        Assert.Equal("TX = 1 / 25", label.Text)
+        Station.Click(Station.Part(Of Button)(f.ViewTS, "pP"))
+        Assert.Equal("TX = 2 / 25", label.Text)
+        Station.Click(Station.Part(Of Button)(f.ViewTS, "mM"))
+        Assert.Equal("TX = 1 / 25", label.Text)
     End Sub
+
+    Private Function ColouredPixels(c As Control) As Integer
+        Using b As New Drawing.Bitmap(c.Width, c.Height)
+            c.DrawToBitmap(b, New Drawing.Rectangle(0, 0, c.Width, c.Height))
+            Dim n = 0
+            For x = 0 To b.Width - 1 Step 2
+                For y = 0 To b.Height - 1 Step 2
+                    If b.GetPixel(x, y).GetSaturation() > 0.5 Then n += 1
+                Next
+            Next
+            Return n
+        End Using
+    End Function
 
     <Fact>
     Public Sub TwoSubJobsRunOneAfterTheOtherAndDcIpGivesChargeabilities()

@@ -93,6 +93,14 @@ Public Module Station
         Return done()
     End Function
 
+    ''' <summary>A part that the program keeps private, such as the DataView tab's colorMap.</summary>
+    Public Function Part(Of T)(owner As Object, name As String) As T
+        ' A WithEvents field is kept as "_" & name.
+        Dim all = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim field = If(owner.GetType().GetField(name, all), owner.GetType().GetField("_" & name, all))
+        Return CType(field.GetValue(owner), T)
+    End Function
+
     Public Function Json(name As String) As JObject
         Return JObject.Parse(File.ReadAllText(Path.Combine(Home, "JSON", name)))
     End Function

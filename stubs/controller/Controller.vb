@@ -102,7 +102,7 @@ Public Class Controller
     ''' One command: Int32 samples, nCols a sample (counter, potential channels, Tx voltage,
     ''' current), four periods of on-time then off-time a stack.
     ''' </summary>
-    Sub WriteData(fileName As String, job As String, p As JObject, cmd As Integer())
+    Public Sub WriteData(fileName As String, job As String, p As JObject, cmd As Integer())
         Dim nCols = CInt(Setting("nCols")), rate = CInt(Setting("SampleRate"))
         Dim onN = CInt(p("OnTime")) * rate \ 1000, offN = CInt(p("OffTime")) * rate \ 1000
         Dim periods = 4 * CInt(p("NoStack"))
