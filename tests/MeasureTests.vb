@@ -20,6 +20,7 @@ Public Class MeasureTests
         Try
             f.rb_dc.Checked = True
             ShortLine(f)
+            f._basicsetting.runDCInversionAfterMeasureDone = True
             Station.Click(f.Btn_AddJob)
             Station.Click(f.Btn_MeasureOnce)
             Assert.True(Station.WaitFor(Function() f.CommLogBox.Text.Contains("Rcvd : DCDONE"), 120))
@@ -46,12 +47,24 @@ Public Class MeasureTests
         Dim width = cm.pictureBox.Width
         Station.Click(Station.Part(Of Button)(cm, "pP"))
         Assert.True(cm.pictureBox.Width > width)
+        ' the inversion ran after the measurement; it redraws the section when it ends
+        Assert.True(Station.WaitFor(Function() Directory.GetFiles(processed, "*.invj").Length = 1, 60))
+        Dim inversion = Station.Part(Of Button)(cm, "Inversion")
+        Station.WaitFor(Function() False, 3)
         Station.Click(Station.Part(Of Button)(cm, "btn_appRMinDec"))
         Assert.Equal("50", cm.tb_rhomin.Text)
         Dim aprj = Directory.GetFiles(processed, "*.aprj")(0)
         File.Delete(aprj)
         Station.Click(Station.Part(Of Button)(cm, "ReCalApp"))
         Assert.True(File.Exists(aprj))
+
+        ' the Inversion button runs it again
+        Dim invj = Directory.GetFiles(processed, "*.invj")(0)
+        File.Delete(invj)
+        Station.Click(inversion)
+        Assert.True(Station.WaitFor(Function() File.Exists(invj) And inversion.Enabled, 60))
+        Assert.Equal("Inversion", inversion.Text)
+        Assert.Contains("invert.m stand-in", Station.Part(Of RichTextBox)(cm, "rtbox_inversion").Text)
 
         ' View T.S.: one transmission a command, stepping with + and -
         f.TabControl.SelectedTab = f.ViewTS.tabPage

@@ -18,7 +18,7 @@ Public Module Station
     ''' <summary>Starts the program on an empty home folder.</summary>
     Public Function Fresh() As Global.cRho.Mainform
         Close()
-        For Each d In Directory.GetDirectories(Home).Where(Function(x) Not x.EndsWith("bin"))
+        For Each d In Directory.GetDirectories(Home).Where(Function(x) Not (x.EndsWith("bin") Or x.EndsWith("elris")))
             Directory.Delete(d, True)
         Next
         Return Open()
