@@ -397,8 +397,11 @@ Partial Public Class Mainform
                     ' Inversion runs only after DC, IP or SP jobs, never after the two test jobs.
                     If Not (msgtext.Equals(_msgComm.TestElDONE) Or msgtext.Equals(_msgComm.TestADCDONE)) Then
                         If _basicsetting.runDCInversionAfterMeasureDone Then
-                            CM.SetSelectedJsonFile(curJson)
-                            CM.runInversion()
+                            ' This is the listener's thread; the DataView tab's controls are the form's.
+                            Invoke(Sub()
+                                       CM.SetSelectedJsonFile(curJson)
+                                       CM.runInversion()
+                                   End Sub)
                         End If
                     End If
 

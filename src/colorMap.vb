@@ -447,9 +447,9 @@ Public Class colorMap
                          Inversion.Enabled = True
                          rtbox_inversion.Visible = False
                      End If
-                     ' Reloading picks up the invj written by the inversion; this call runs on the
-                     ' worker thread.
-                     Call redrawData()
+                     ' Reloading picks up the invj written by the inversion; it touches the
+                     ' controls, so it runs on their thread.
+                     Inversion.Invoke(Sub() redrawData())
                      Dim r As Integer = myProcess.ExitCode
                      myProcess.Close()
                      myProcess.Dispose()

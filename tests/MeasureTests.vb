@@ -139,7 +139,8 @@ Public Class MeasureTests
             c.Stop()
         End Try
         For ch = 0 To 9
-            Dim line = f.LogBox.Lines.Last(Function(l) l.StartsWith("ADC " & ch & "  =  "))
+            Dim name = "ADC " & ch & "  =  "
+            Dim line = f.LogBox.Lines.Last(Function(l) l.StartsWith(name))
             Assert.InRange(Double.Parse(line.Split("="c)(1)), 100 * (ch + 1) - 1, 100 * (ch + 1) + 1)
         Next
     End Sub
