@@ -324,13 +324,14 @@ Partial Public Class Mainform
                         SB.relayNo(i, 0), SB.relayNo(i, 1), SB.flip(i, 0),
                         SB.electrodeNo(i, 2), SB.electrodeNo(i, 3), SB.relayNo(i, 2), SB.relayNo(i, 3), SB.flip(i, 1)}
                 Else  ' nrelaybox -0
-                    ' The defaults assume every earlier box holds 48 relays. Example: i=1 gives
-                    ' E1/R1=49, E2/R2=72, E3/R3=73, E4/R4=96, with both flips 1.
+                    ' The defaults number on after the relays of the earlier boxes. Example: i=1
+                    ' after a 48-relay box gives E1/R1=49, E2/R2=72, E3/R3=73, E4/R4=96, with
+                    ' both flips 1.
                     SB.nRelaysBox(i) = 48
                     Dim j As Integer = SB.nRelaysBox(i)
                     Dim k As Double = j / 2
                     Dim l As Double = j / 2 + 1
-                    Dim m As Integer = i * j
+                    Dim m As Integer = SB.nRelaysBox.Take(i).Sum()
                     ' define row value
                     row =
                         {i, SB.GroupID(i), j, 1 + m, k + m, 1 + m, k + m, 1, l + m, j + m, l + m, j + m, 1}

@@ -51,5 +51,10 @@ Public Class SwitchBoxTests
 
         Station.Click(f.Btn_decSB)
         Assert.Equal(1, CInt(Station.Json("SwitchBox.json")("noSB")))
+
+        ' a box added after a 24-relay box numbers on from relay 25
+        Station.Click(f.Btn_incSB)
+        Assert.Equal({25, 48, 49, 72}, Station.Json("SwitchBox.json")("relayNo")(1).Select(Function(v) CInt(v)).ToArray())
+        Assert.True(f.Visible)
     End Sub
 End Class
