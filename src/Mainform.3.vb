@@ -33,6 +33,10 @@ Partial Class Mainform
 
             measureOnce = False
             testELADC = False
+            DCwork.cParam.DoElectrodeTest = False
+            IPwork.cParam.DoElectrodeTest = False
+            DCwork.cParam.DoADCTest = False
+            IPwork.cParam.DoADCTest = False
 
             Dim result As DialogResult = MessageBox.Show("Start Monitoring?", "monitoring", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = DialogResult.Yes Then
