@@ -363,6 +363,10 @@ Public Class colorMap
                      Console.WriteLine(s)
                      Call appendRtbText.Invoke(rtbox_inversion, s)
                      '
+                     If (String.IsNullOrEmpty(selectedAprjFile) Or String.IsNullOrEmpty(dataDir)) Then
+                         Console.WriteLine(" Null " & selectedAprjFile)
+                         Return
+                     End If
                      If Inversion.InvokeRequired Then
                          Inversion.Invoke(Sub()
                                               Inversion.Text = "Inv ..."
@@ -382,10 +386,6 @@ Public Class colorMap
                      Dim d As String = Path.Combine(dataDir, "Processed")
                      Console.WriteLine(f)
                      Console.WriteLine(d)
-                     If (String.IsNullOrEmpty(selectedAprjFile) Or String.IsNullOrEmpty(dataDir)) Then
-                         Console.WriteLine(" Null " & selectedAprjFile)
-                         Return
-                     End If
                      ' On Windows octave-cli must be found through PATH; elsewhere a fixed path is
                      ' used.
                      If (os.Platform = PlatformID.Win32NT) Then

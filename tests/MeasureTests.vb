@@ -58,9 +58,20 @@ Public Class MeasureTests
         Station.Click(Station.Part(Of Button)(cm, "ReCalApp"))
         Assert.True(File.Exists(aprj))
 
-        ' the Inversion button runs it again
+        ' after a restart, Inversion with no json chosen does nothing and stays usable; with the
+        ' json chosen it runs again
         Dim invj = Directory.GetFiles(processed, "*.invj")(0)
         File.Delete(invj)
+        f = Station.Restart()
+        cm = Station.Part(Of Global.cRho.colorMap)(f, "CM")
+        f.TabControl.SelectedTab = cm.tabPage
+        inversion = Station.Part(Of Button)(cm, "Inversion")
+        Station.Click(inversion)
+        Station.WaitFor(Function() False, 2)
+        Assert.True(inversion.Enabled)
+        Assert.Equal("Inversion", inversion.Text)
+        cm.fileListBox_.SelectedIndex = 0
+        Station.Pump()
         Station.Click(inversion)
         Assert.True(Station.WaitFor(Function() File.Exists(invj) And inversion.Enabled, 60))
         Assert.Equal("Inversion", inversion.Text)
