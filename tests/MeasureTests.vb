@@ -144,10 +144,11 @@ Public Class MeasureTests
             Assert.Contains("27 ~ 28  =  2.55", f.LogBox.Text)
 
             ' Start Monitoring after the test measures at its first slot, which the start buttons
-            ' put at the next full minute (a slot less than timeGap ahead would be passed over)
+            ' put at the next full minute: an hour back stops at now, a minute on passes it (a slot
+            ' less than timeGap ahead would be passed over)
             Station.Click(f.Btn_AddJob)
             Station.WaitFor(Function() Date.Now.Second < 50, 15)
-            Station.Click(f.btn_smmm1)
+            Station.Click(f.btn_smhh1)
             Station.Click(f.btn_spmm1)
             Station.Click(f.Btn_Monitoring, DialogResult.Yes)
             Assert.True(Station.WaitFor(Function() f.CommLogBox.Text.Contains("Rcvd : DCDONE"), 150))
