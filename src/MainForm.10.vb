@@ -399,6 +399,7 @@ Partial Public Class Mainform
                         If _basicsetting.runDCInversionAfterMeasureDone Then
                             ' This is the listener's thread; the DataView tab's controls are the form's.
                             Invoke(Sub()
+                                       CM.setFileListBox(IO.Path.GetDirectoryName(curJson))
                                        CM.SetSelectedJsonFile(curJson)
                                        CM.runInversion()
                                    End Sub)

@@ -114,6 +114,7 @@ Public Class MeasureTests
             Station.Click(f.Btn_AddJob)
             f.rb_dcip.Checked = True
             Station.Click(f.Btn_AddJob)
+            f._basicsetting.runDCInversionAfterMeasureDone = True
             Station.Click(f.Btn_MeasureOnce)
             Assert.True(Station.WaitFor(Function() f.CommLogBox.Text.Contains("Rcvd : IPDONE"), 240))
         Finally
@@ -128,6 +129,8 @@ Public Class MeasureTests
         For Each ext In {".apr", ".aprj", ".d60"}
             Assert.Single(Directory.GetFiles(Path.Combine(Station.Home, "local", "DataIP", "Processed"), "*" & ext))
         Next
+        ' the inversion after IPDONE reads the IP .aprj from DataIP
+        Assert.True(Station.WaitFor(Function() Directory.GetFiles(Path.Combine(Station.Home, "local", "DataIP", "Processed"), "*.invj").Length = 1, 60))
     End Sub
 
     <Fact>
