@@ -279,8 +279,9 @@ Partial Public Class Mainform
     End Sub
 
     Private Sub tb_serverChkInt_TextChanged(sender As Object, e As EventArgs) Handles tb_serverChkInt.TextChanged
+        ' Text that is no Integer (pasted, or too many digits) stores 0, as an empty box does.
         If tb_serverChkInt.Text <> Nothing Then
-            _basicsetting.ServerChkInt = CInt(tb_serverChkInt.Text)
+            Integer.TryParse(tb_serverChkInt.Text, _basicsetting.ServerChkInt)
         Else
             _basicsetting.ServerChkInt = 0
         End If
@@ -294,9 +295,10 @@ Partial Public Class Mainform
     End Sub
     Private Sub tb_serverPort_TextChanged(sender As Object, e As EventArgs) Handles tb_serverPort.TextChanged
 
-        ' An empty box stores port 0; KeyPress lets only digits and control keys through.
+        ' An empty box stores port 0, and so does text that is no Integer (pasted, or too many
+        ' digits); KeyPress lets only digits and control keys through.
         If tb_serverPort.Text <> Nothing Then
-            _basicsetting.ServerPort = CInt(tb_serverPort.Text)
+            Integer.TryParse(tb_serverPort.Text, _basicsetting.ServerPort)
         Else
             _basicsetting.ServerPort = 0
         End If

@@ -132,7 +132,7 @@ Partial Public Class Mainform
             End While
 
             'Pause for 30 seconds
-            If i < MaxIdx And Not testELADC Then
+            If i < MaxIdx And Not (DCwork.cParam.DoElectrodeTest Or DCwork.cParam.DoADCTest) Then
 
                 ' The handler is added for each pause and removed by OnTimeEvent after 30 ticks,
                 ' so only one is attached at a time. There is no pause after the last subjob or
@@ -466,12 +466,13 @@ Partial Public Class Mainform
     End Sub
 
     Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim i As Integer
-        While i < My.Application.OpenForms.Count
+        ' From the last form down, so closing one does not move the forms still to be visited.
+        Dim i As Integer = My.Application.OpenForms.Count - 1
+        While i >= 0
             If Not My.Application.OpenForms(i) Is Me Then
                 My.Application.OpenForms(i).Close()
             End If
-            i += 1
+            i -= 1
         End While
     End Sub
 

@@ -171,7 +171,9 @@ Partial Class Mainform
             ' exits.
             process.Start()
 
-            ' Wait for the process to finish
+            ' The redirected output is read to its end, so a script that writes more than the
+            ' pipe holds does not block; then wait for the process to finish
+            process.StandardOutput.ReadToEnd()
             process.WaitForExit()
             ' Dispose the process object to release system resources
             process.Close()
@@ -451,13 +453,15 @@ Partial Class Mainform
     End Function
 
     ''' <summary>
-    ''' The button is not used here; the radio buttons alone choose the task. The result is 0 if
-    ''' neither radio button is checked.
+    ''' The SP buttons choose the SP task; for the others the radio buttons alone choose the task.
+    ''' The result is 0 if neither radio button is checked.
     ''' </summary>
     Private Function findwork2(btn As Button)
         Dim work As Integer
         Dim btnname As String = btn.Name
-        If rb_dc.Checked Then
+        If btnname.Contains("SP") Then
+            work = 3 'SP
+        ElseIf rb_dc.Checked Then
             work = 1 'DC
         ElseIf rb_dcip.Checked Then
             work = 2 'DC-IP

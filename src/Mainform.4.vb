@@ -247,6 +247,7 @@ Partial Public Class Mainform
         'Confirm StartTime is not less than Now
         If taskDict(btNo).mParam.StartDate < Now Then
             taskDict(btNo).mParam.StartDate = SetSecZero(Now)
+            taskDict(btNo + 1).mParam.StartDate = taskDict(btNo).mParam.StartDate
         End If
 
         ' This runs after the start is clamped to Now, so a start pulled forward to Now still
@@ -325,6 +326,7 @@ Partial Public Class Mainform
         'Confirm StartTime is not less than Now
         If taskDict(btNo).mParam.StartDate < Now Then
             taskDict(btNo).mParam.StartDate = SetSecZero(Now)
+            taskDict(btNo + 1).mParam.StartDate = taskDict(btNo).mParam.StartDate
         End If
 
         If DateDiff(DateInterval.Minute, taskDict(btNo).mParam.StartDate, taskDict(btNo).mParam.EndDate) < PredefinedValues.timeSpan Then

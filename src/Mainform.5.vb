@@ -315,9 +315,10 @@ Partial Public Class Mainform
             loP = dgv_SB.RowCount - 1
             upP = sbNo - 1
             For i As Integer = loP To upP
-                ' Once a box with no stored electrodes is found, this box, all later boxes and all
-                ' later calls get default rows.
-                If cP.SBloaded And SB.electrodeNo(i, 0) = 0 Then cP.SBloaded = False
+                ' Once a box with no stored relays is found, this box, all later boxes and all
+                ' later calls get default rows. A stored box with an unused first pair keeps its
+                ' rows, though its first electrode is 0.
+                If cP.SBloaded And SB.nRelaysBox(i) = 0 Then cP.SBloaded = False
                 Dim row(12) As String
                 If cP.SBloaded Then   'StartUp
                     row = {i, SB.GroupID(i), SB.nRelaysBox(i), SB.electrodeNo(i, 0), SB.electrodeNo(i, 1),
@@ -448,6 +449,9 @@ Partial Public Class Mainform
             End If
             dgv_SB.Rows(cEl.Y).Cells(iR3).Value = udFlag * Math.Abs(r3)
             dgv_SB.Rows(cEl.Y).Cells(iR4).Value = udFlag * Math.Abs(r4)
+        Else
+            ' Only a relay cell is used or unused; on a flip, size or group cell nothing changes.
+            Exit Sub
         End If
         ' A zero step makes changeCell only reapply the limits and renumber.
         incVal = 0

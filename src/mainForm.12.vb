@@ -320,7 +320,7 @@ Partial Public Class Mainform
         ''' reported. A Duration of zero or less raises only Finished.
         ''' </summary>
         Public Sub StartCountDown(ByVal Duration As Double, ByVal Increment As Double)
-            ' DateAndTime.Timer counts seconds since midnight.
+            ' DateAndTime.Timer counts seconds since midnight, so past midnight a day is added.
             Dim StartTime As Double = DateAndTime.Timer
             Dim TimePassed As Double = 0
             Dim LastUpdate As Double = 0
@@ -331,7 +331,7 @@ Partial Public Class Mainform
                     LastUpdate += Increment
                     RaiseEvent UpdateTime(Duration - LastUpdate)
                 End If
-                TimePassed = DateAndTime.Timer - StartTime
+                TimePassed = (DateAndTime.Timer - StartTime + 86400) Mod 86400
             Loop
             RaiseEvent Finished()
         End Sub

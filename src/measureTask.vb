@@ -683,7 +683,7 @@ Public Class measureTask
                     mParam.Cmds(i5, 1) = mParam.Cmd1(i2, 1)
 
                     i1 = i0 + 2
-                    i4 = Math.Min(5 + i0 + 2, mParam.NoCh(i2) + 2) - 1
+                    i4 = Math.Min(mParam.NoAdChUse + i0 + 2, mParam.NoCh(i2) + 2) - 1
 
                     For i = i1 To i4
                         mParam.Cmds(i5, (i - i0 - 1) * 2) = mParam.Cmd1(i2, i)

@@ -54,4 +54,15 @@ Public Class ScheduleTests
         Station.Click(f.btn_pd1)
         Assert.Equal(240 + 1440, CInt((Date.Parse(f.btn_enddate01.Text) - start).TotalMinutes))
     End Sub
+
+    <Fact>
+    Public Sub AStartMovedBeforeNowStartsTheDcAndTheIpTaskNow()
+        Dim f = Station.Fresh()
+        Dim dc = Station.Part(Of Global.cRho.measureTask)(f, "DCwork")
+        Dim ip = Station.Part(Of Global.cRho.measureTask)(f, "IPwork")
+        Station.Click(f.btn_smd1)
+        Assert.Equal(dc.mParam.StartDate, ip.mParam.StartDate)
+        Station.Click(f.btn_smhh1)
+        Assert.Equal(dc.mParam.StartDate, ip.mParam.StartDate)
+    End Sub
 End Class

@@ -18,5 +18,9 @@ Public Class SettingTests
 
         f.rb_local.Checked = True
         Assert.False(f.bt_registerSystem.Enabled)
+
+        ' a port of too many digits is stored as 0, as an empty box is
+        f.tb_serverPort.Text = "99999999999"
+        Assert.Equal(0, CInt(Station.Json("Basic.json")("ServerPort")))
     End Sub
 End Class

@@ -30,6 +30,9 @@ Public Class SwitchBoxTests
         f.dgv_SB.CurrentCell = f.dgv_SB.Rows(1).Cells(1)
         Station.Click(f.Btn_p1s)
         Assert.Equal(1, CInt(Station.Json("SwitchBox.json")("GroupID")(1)))
+        ' Use on a group cell changes nothing
+        Station.Click(f.Btn_use)
+        Assert.Equal(1, CInt(Station.Json("SwitchBox.json")("GroupID")(1)))
 
         ' unused range takes no electrode numbers
         f.dgv_SB.CurrentCell = f.dgv_SB.Rows(0).Cells(5)
@@ -38,6 +41,12 @@ Public Class SwitchBoxTests
         Assert.True(CInt(sb("relayNo")(0)(0)) < 0)
         Assert.Equal(0, CInt(sb("electrodeNo")(0)(0)))
         Assert.Equal(1, CInt(sb("electrodeNo")(0)(2)))
+        ' a restart keeps the box as it was saved
+        f = Station.Restart()
+        f.TabControl.SelectedTab = f.TabSwitchBox
+        Assert.True(CInt(f.dgv_SB.Rows(0).Cells(5).Value) < 0)
+        Assert.Equal(-1, CInt(f.dgv_SB.Rows(0).Cells(7).Value))
+        f.dgv_SB.CurrentCell = f.dgv_SB.Rows(0).Cells(5)
         Station.Click(f.Btn_use)
         Assert.Equal(1, CInt(Station.Json("SwitchBox.json")("electrodeNo")(0)(0)))
 
