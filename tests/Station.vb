@@ -54,15 +54,6 @@ Public Module Station
 
     ''' <summary>Clicks a button and answers the message boxes it shows with answer.</summary>
     Public Sub Click(b As Button, Optional answer As DialogResult = DialogResult.OK)
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each o As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If o.Modal Then
-                                       o.DialogResult = answer
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
         ' A button clicks only while its tab page is shown.
         Dim c As Control = b
         While c IsNot Nothing
@@ -70,10 +61,27 @@ Public Module Station
             c = c.Parent
         End While
         Pump()
-        b.PerformClick()
+        Answered(AddressOf b.PerformClick, answer)
+    End Sub
+
+    ''' <summary>Runs act and answers the message boxes it shows; returns how often it answered.</summary>
+    Public Function Answered(act As Action, Optional answer As DialogResult = DialogResult.OK) As Integer
+        Dim n = 0
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each o As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If o.Modal Then
+                                       o.DialogResult = answer
+                                       n += 1
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        act()
         t.Stop()
         Pump()
-    End Sub
+        Return n
+    End Function
 
     ''' <summary>Starts the controller stand-in on its own thread; Stop ends it.</summary>
     Public Function StartController() As Global.controller.Controller

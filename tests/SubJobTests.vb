@@ -26,5 +26,12 @@ Public Class SubJobTests
         f.JobListBox.SelectedIndex = 0
         Station.Click(f.Btn_DelJob)
         Assert.Empty(f.JobListBox.Items)
+
+        ' a job whose switch box file is gone says so when it is chosen
+        Station.Click(f.Btn_AddJob)
+        For Each sb In Directory.GetFiles(json, "SBDC*.json")
+            File.Delete(sb)
+        Next
+        Assert.True(Station.Answered(Sub() f.JobListBox.SelectedIndex = 0) > 0)
     End Sub
 End Class
