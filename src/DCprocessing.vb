@@ -35,6 +35,7 @@ Module DCprocessing
 
         Dim Socn As Object = ser.Deserialize(fid1, P.GetType)
         P = If(Socn Is Nothing, New measureTask.ControlParameter, DirectCast(Socn, measureTask.ControlParameter))
+        fid1.Close()
 
         '------------------
         numpnts = (P.OnTime + P.OffTime) * 4 * P.NoStack * SampleRate / 1000
@@ -74,6 +75,7 @@ Module DCprocessing
 
         Dim Socn As Object = ser.Deserialize(fid1, P.GetType)
         P = If(Socn Is Nothing, New measureTask.ControlParameter, DirectCast(Socn, measureTask.ControlParameter))
+        fid1.Close()
 
         '------------------
         numpnts = (P.OnTime + P.OffTime) * 4 * P.NoStack * SampleRate / 1000
@@ -140,6 +142,8 @@ Module DCprocessing
         Dim nrow As Integer
         Dim NexcludeDC As Integer
 
+        ' A missing data file (readBinaryFile gives Nothing) leaves its readings out.
+        If D Is Nothing Then Return
         NoRow = D.GetUpperBound(0)  'no of samples
         NoCol = D.GetUpperBound(1)
 
@@ -305,6 +309,7 @@ Module DCprocessing
         Dim SiteName = Mainform._basicsetting
         Dim Socn As Object = ser.Deserialize(fid1, P.GetType)
         P = If(Socn Is Nothing, New measureTask.ControlParameter, DirectCast(Socn, measureTask.ControlParameter))
+        fid1.Close()
 
         WriteAprFile(PredefinedValues.Rhoa01, PredefinedValues.Rhoa11, P, Mainform._basicsetting.SiteName, Mainform._basicsetting.LineName)
 
@@ -383,14 +388,15 @@ Module DCprocessing
                 Using stream1 As New IO.FileStream(fname1, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
                 End Using
             Catch exception1 As Exception
-                FileClose(fname1)
+                ' The lock is this method's own writer, left open by the error
+                Fid1?.Close()
             End Try
 
             Try
                 Using stream2 As New IO.FileStream(fname2, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
                 End Using
             Catch exception2 As Exception
-                FileClose(fname2)
+                Fid2?.Close()
             End Try
         End Try
 
@@ -444,9 +450,9 @@ Module DCprocessing
         Dim bytescount As Integer = 4
         Dim Integers(bytes.Length \ bytescount - 1) As Integer
         ' Pinning keeps the array at a fixed address while Marshal.Copy writes raw bytes into it.
-        ' The bytes land in host order.
+        ' The bytes land in host order; trailing bytes short of a whole integer are left out.
         Dim pinnedArray As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.Alloc(Integers, Runtime.InteropServices.GCHandleType.Pinned)
-        System.Runtime.InteropServices.Marshal.Copy(bytes, 0, pinnedArray.AddrOfPinnedObject, bytes.Length)
+        System.Runtime.InteropServices.Marshal.Copy(bytes, 0, pinnedArray.AddrOfPinnedObject, Integers.Length * bytescount)
         pinnedArray.Free()
         Return Integers
     End Function

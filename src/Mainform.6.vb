@@ -101,12 +101,13 @@ Partial Public Class Mainform
             Dim file As System.IO.StreamReader
             Dim deserializer As JsonSerializer
             file = New System.IO.StreamReader(Dirstruct.JSONDir & PredefinedValues.sbJson)
-            deserializer = New JsonSerializer
-            ' GetType is called on the current SB, so SB must already hold an instance before
-            ' loading; the same holds for DCwork.mParam and _basicsetting below.
-            SB = CType(deserializer.Deserialize(file, SB.GetType), switchBox)
-            file.Close()
-            file.Dispose()
+            Using file
+                deserializer = New JsonSerializer
+                ' GetType is called on the current SB, so SB must already hold an instance before
+                ' loading; the same holds for DCwork.mParam and _basicsetting below.
+                SB = CType(deserializer.Deserialize(file, SB.GetType), switchBox)
+                file.Close()
+            End Using
 
         End If
         'Control parameter when  DC MeasureParameter is submitted
@@ -115,29 +116,32 @@ Partial Public Class Mainform
             Dim file As System.IO.StreamReader
             Dim deserializer As JsonSerializer
             file = New System.IO.StreamReader(Dirstruct.JSONDir & PredefinedValues.DCJson)
-            deserializer = New JsonSerializer
-            DCwork.mParam = CType(deserializer.Deserialize(file, DCwork.mParam.GetType), measureTask.MeasureParameter)
-            file.Close()
-            file.Dispose()
+            Using file
+                deserializer = New JsonSerializer
+                DCwork.mParam = CType(deserializer.Deserialize(file, DCwork.mParam.GetType), measureTask.MeasureParameter)
+                file.Close()
+            End Using
         End If
         If FileIO.FileSystem.FileExists(Dirstruct.JSONDir & PredefinedValues.IPJson) Then
             cP.IPworkloaded = True
             Dim file As System.IO.StreamReader
             Dim deserializer As JsonSerializer
             file = New System.IO.StreamReader(Dirstruct.JSONDir & PredefinedValues.IPJson)
-            deserializer = New JsonSerializer
-            IPwork.mParam = CType(deserializer.Deserialize(file, IPwork.mParam.GetType), measureTask.MeasureParameter)
-            file.Close()
-            file.Dispose()
+            Using file
+                deserializer = New JsonSerializer
+                IPwork.mParam = CType(deserializer.Deserialize(file, IPwork.mParam.GetType), measureTask.MeasureParameter)
+                file.Close()
+            End Using
         End If
         If FileIO.FileSystem.FileExists(Dirstruct.JSONDir & PredefinedValues.Basicjson) Then
             Dim file As System.IO.StreamReader
             Dim deserializer As JsonSerializer
             file = New System.IO.StreamReader(Dirstruct.JSONDir & PredefinedValues.Basicjson)
-            deserializer = New JsonSerializer
-            _basicsetting = CType(deserializer.Deserialize(file, _basicsetting.GetType), BasicSetting)
-            file.Close()
-            file.Dispose()
+            Using file
+                deserializer = New JsonSerializer
+                _basicsetting = CType(deserializer.Deserialize(file, _basicsetting.GetType), BasicSetting)
+                file.Close()
+            End Using
             With _basicsetting
                 PredefinedValues.interval = .interval
                 PredefinedValues.timeSpan = .timeSpan
@@ -151,12 +155,13 @@ Partial Public Class Mainform
                 If .LineName.Length = 0 Then
                     .LineName = "Line01"
                 End If
-                ' nCol takes the file's value before the 2023 override, so it keeps that value
-                ' while _basicsetting.nCols becomes 23 and is saved that way by saveWork.
+                ' With the 2023 gain setting the column count is 23, in use and as saved by
+                ' saveWork.
                 PredefinedValues.nCol = .nCols
                 If .GainSetting = 2023 Then
                     .CurrentSensingPolarity = 0
                     .nCols = 23
+                    PredefinedValues.nCol = .nCols
                 End If
                 ' Runs after the DC parameter file is read, so the basic setting interval
                 ' overrides the one stored there.
@@ -185,6 +190,7 @@ Partial Public Class Mainform
 
                 sw = System.IO.File.CreateText(LogFile)
                 sw.WriteLine(LogFile)
+                sw.WriteLine(str)
                 sw.Close()
                 appendRtbText(Me.LogBox, $" Log file created : {LogFile} ")
             End If
@@ -376,10 +382,11 @@ Partial Public Class Mainform
         If fnjson.Equals("") Then Return
 
         reader = New System.IO.StreamReader(fnjson)
-        ctrlParam = CType(serializer.Deserialize(reader, ctrlParam.GetType), measureTask.ControlParameter)
-        reader.Close()
-        reader.Dispose()
-        WriteAprFile(System.IO.Path.GetDirectoryName(curJson), PredefinedValues.Rhoa01, PredefinedValues.R01, ctrlParam, PredefinedValues.Ra01, PredefinedValues.Mg, PredefinedValues.Mg_A, PredefinedValues.Mg_S, PredefinedValues.Mg_L, PredefinedValues.Mg_C, _basicsetting.SiteName, _basicsetting.LineName)
+        Using reader
+            ctrlParam = CType(serializer.Deserialize(reader, ctrlParam.GetType), measureTask.ControlParameter)
+            reader.Close()
+        End Using
+        WriteAprFile(System.IO.Path.GetDirectoryName(fnjson), PredefinedValues.Rhoa01, PredefinedValues.R01, ctrlParam, PredefinedValues.Ra01, PredefinedValues.Mg, PredefinedValues.Mg_A, PredefinedValues.Mg_S, PredefinedValues.Mg_L, PredefinedValues.Mg_C, _basicsetting.SiteName, _basicsetting.LineName)
     End Sub
 
     Public Sub WriteAprFile(dataDir As String _
@@ -508,13 +515,15 @@ Partial Public Class Mainform
             str0 = Newtonsoft.Json.JsonConvert.SerializeObject(dd, Formatting.Indented)
             System.IO.File.WriteAllText(fnj, str0)
         Catch ex As Exception
+            appendRtbText(CommLogBox, "WriteAprFile : " + ex.ToString)
             Try
                 Using fs As IO.FileStream = New IO.FileStream(fn, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
                     ' do nothing, just checking for locks
                 End Using
 
             Catch
-                FileClose(CInt(fn))
+                ' The lock is this method's own writers, left open by the error
+                sw?.Close() : sw2?.Close()
             End Try
         End Try
     End Sub

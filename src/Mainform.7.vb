@@ -42,11 +42,11 @@ Partial Public Class Mainform
 
             PredefinedValues.nCol = _basicsetting.nCols
             Dim P As New measureTask.ControlParameter()
-            Dim str As StreamReader = New StreamReader(curJson)
-            Dim reader As JsonSerializer = New JsonSerializer()
-            P = reader.Deserialize(str, P.GetType())
-            str.Close()
-            str.Dispose()
+            Using str As StreamReader = New StreamReader(curJson)
+                Dim reader As JsonSerializer = New JsonSerializer()
+                P = reader.Deserialize(str, P.GetType())
+                str.Close()
+            End Using
 
             Dim MaxN As Integer = P.MaxN
             Dim nAlpha As Integer = (P.ElEnd - P.ElStart) \ P.ElInc + 1
@@ -94,11 +94,11 @@ Partial Public Class Mainform
                 Dim icmd As Integer = Convert.ToInt32(Datafile.Substring(Datafile.Length - 7, 3))
 
                 Dim P As New measureTask.ControlParameter()
-                Dim str As StreamReader = New StreamReader(curJson)
-                Dim reader As JsonSerializer = New JsonSerializer()
-                P = reader.Deserialize(str, P.GetType())
-                str.Close()
-                str.Dispose()
+                Using str As StreamReader = New StreamReader(curJson)
+                    Dim reader As JsonSerializer = New JsonSerializer()
+                    P = reader.Deserialize(str, P.GetType())
+                    str.Close()
+                End Using
 
                 Dim Pel1 As Integer = P.electrodes(P.TestCmds(icmd - 1, 0))
                 Dim Pel2 As Integer = P.electrodes(P.TestCmds(icmd - 1, 1))
@@ -116,11 +116,11 @@ Partial Public Class Mainform
                 Dim icmd As Integer = Convert.ToInt32(Datafile.Substring(Datafile.Length - 7, 3))
 
                 Dim P As New measureTask.ControlParameter()
-                Dim str As StreamReader = New StreamReader(curJson)
-                Dim reader As JsonSerializer = New JsonSerializer()
-                P = reader.Deserialize(str, P.GetType())
-                str.Close()
-                str.Dispose()
+                Using str As StreamReader = New StreamReader(curJson)
+                    Dim reader As JsonSerializer = New JsonSerializer()
+                    P = reader.Deserialize(str, P.GetType())
+                    str.Close()
+                End Using
 
                 Dim Pel1 As Integer = P.electrodes(P.TestCmds(icmd - 1, 0))
                 Dim Pel2 As Integer = P.electrodes(P.TestCmds(icmd - 1, 1))
@@ -220,7 +220,7 @@ Partial Public Class Mainform
             ' These clamps keep index - 1 and index inside the array. Times outside the sampled
             ' range are extrapolated from an end pair.
             If index >= ArrMi.Length Then
-                index -= 2
+                index = ArrMi.Length - 1
             End If
             If index = 0 Then
                 index = 1
@@ -276,11 +276,11 @@ Partial Public Class Mainform
         Dim datalength As Integer
 
         Dim P As New measureTask.ControlParameter()
-        Dim str As StreamReader = New StreamReader(Path.Combine(dataDir, _fnJson))
-        Dim reader As JsonSerializer = New JsonSerializer()
-        P = reader.Deserialize(str, P.GetType())
-        str.Close()
-        str.Dispose()
+        Using str As StreamReader = New StreamReader(Path.Combine(dataDir, _fnJson))
+            Dim reader As JsonSerializer = New JsonSerializer()
+            P = reader.Deserialize(str, P.GetType())
+            str.Close()
+        End Using
 
         ' nCol is same in the Mainform
         PredefinedValues.nCol = _basicsetting.nCols
@@ -368,9 +368,10 @@ Partial Public Class Mainform
             Exit Sub
         Else
             str = New StreamReader(fnJson)
-            P = reader.Deserialize(str, P.GetType())
-            str.Close()
-            str.Dispose()
+            Using str
+                P = reader.Deserialize(str, P.GetType())
+                str.Close()
+            End Using
         End If
 
         ' nCol is same in the Mainform
@@ -505,8 +506,9 @@ Partial Public Class Mainform
                         End If
                     Next
 
-                    Array.Sort(window)
-                    Dim halfWindowLength As Integer = filterSize \ 2
+                    ' Near the ends only the filled part of the window takes part.
+                    Array.Sort(window, 0, windowIndex)
+                    Dim halfWindowLength As Integer = windowIndex \ 2
                     inputArray(i, col) = window(halfWindowLength)
                 Next
             Next

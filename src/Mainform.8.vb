@@ -290,8 +290,8 @@ Partial Public Class Mainform
 
     ''' <summary>
     ''' The bytes are reinterpreted as 32-bit integers in machine byte order: 8 bytes give 2
-    ''' integers, and an empty array gives an empty result. bytes.Length must be a multiple of 4 so
-    ''' the copy fits in newdat.
+    ''' integers, and an empty array gives an empty result. Trailing bytes short of a whole integer
+    ''' are left out, so the copy fits in newdat.
     ''' </summary>
     Private Function BytesToIntegers(ByVal bytes() As Byte) As Integer()
         Dim CompressionRate As Integer = 4
@@ -301,7 +301,7 @@ Partial Public Class Mainform
         ' it is freed right after the copy.
         Dim managedBuffer As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(newdat, System.Runtime.InteropServices.GCHandleType.Pinned)
 
-        System.Runtime.InteropServices.Marshal.Copy(bytes, 0, managedBuffer.AddrOfPinnedObject(), bytes.Length)
+        System.Runtime.InteropServices.Marshal.Copy(bytes, 0, managedBuffer.AddrOfPinnedObject(), newdat.Length * CompressionRate)
         managedBuffer.Free()
         Return newdat
     End Function
@@ -522,8 +522,8 @@ Partial Public Class Mainform
                                     n = Math.Abs(ElNo(1) - ElNo(ElNo.GetUpperBound(0)))
                                 End If
                                 ' The same electrodes as 1, 2, 3 and 4 give a bracket of -1/3, so
-                                ' Geo = -6π·Elspacing.
-                                Geo = 2 * Math.PI * P.Elspacing / ((1 / a - 1 / b - 1 / m + 1 / n))
+                                ' Geo = 6π·Elspacing, with the sign of the IP variant.
+                                Geo = -2 * Math.PI * P.Elspacing / ((1 / a - 1 / b - 1 / m + 1 / n))
                                 idx += 2
                                 Rhoa01(elseq, elleft) = Geo * Contactpoint(iCol)
                                 Dim x As Single = ((elleft + 1) * 2 + elseq + 1) / 2

@@ -272,11 +272,12 @@ Partial Public Class Mainform
                                     bl = Math.Abs((ElNo(1) - ElNo(i + 2)))
                                     br = Math.Abs((ElNo(1) - ElNo(ElNo.GetUpperBound(0))))
                                 End If
-                                ' Four-electrode factor with distances in electrode numbers.
-                                ' Example: al = 1, ar = 2, bl = 3, br = 2 give a denominator of
-                                ' 0.667 and temp = 3 * pi * Elspacing. A zero distance makes its
-                                ' term infinite instead of throwing.
-                                temp = 2 * Math.PI * P.Elspacing / (1.0 / al - 1.0 / ar - 1.0 / bl + 1.0 / br)
+                                ' Four-electrode factor with distances in electrode numbers, with
+                                ' the sign of the measured potentials. Example: al = 2, ar = 3,
+                                ' bl = 1, br = 2 give a denominator of -1/3 and temp = 6 * pi *
+                                ' Elspacing. A zero distance makes its term infinite instead of
+                                ' throwing.
+                                temp = -2 * Math.PI * P.Elspacing / (1.0 / al - 1.0 / ar - 1.0 / bl + 1.0 / br)
                                 i = i + 2
                                 Rhoa01(idx, cnt) = temp * MW(k)
                                 Dim x, y As Single
