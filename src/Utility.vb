@@ -129,13 +129,15 @@ Public Class TimeSeriesView
             Else
                 selectedJSONFileFull = IO.Path.Combine(dataDir, selectedJSONFile)
             End If
+            ' Every exception in this method is swallowed, so a file that fails to open or parse
+            ' leaves P empty, not holding the previous file's parameters.
+            P = New measureTask.ControlParameter
             SR = New IO.StreamReader(selectedJSONFileFull)
-            Serializer = New Newtonsoft.Json.JsonSerializer
-            ' Every exception in this method is swallowed, so a file that fails to parse leaves P
-            ' holding the previous file's parameters.
-            P = CType(Serializer.Deserialize(SR, P.GetType), measureTask.ControlParameter)
-            SR.Close()
-            SR.Dispose()
+            Using SR
+                Serializer = New Newtonsoft.Json.JsonSerializer
+                P = CType(Serializer.Deserialize(SR, P.GetType), measureTask.ControlParameter)
+                SR.Close()
+            End Using
             rtbox_fileinfo.Clear()
             Dim i As Integer
             Dim str As String
@@ -148,6 +150,7 @@ Public Class TimeSeriesView
             str = " " & PredefinedValues.arraytypename(P.Arraytype) & "  EL # : " & P.ElStart & " ~ " & P.ElEnd & " Spacing=" & P.Elspacing & " N=" & P.MaxN & " cycleLen=" & P.CycleLenval & " Stack=" & P.NoStack
             rtbox_fileinfo.AppendText(str)
         Catch ex As Exception
+            rtbox_fileinfo.Clear()
         End Try
     End Sub
     Public Sub setFileListBox(_datadir As String)
@@ -185,8 +188,7 @@ Public Class TimeSeriesView
             nc = mainform._basicsetting.nCols - 1
             Dim fn As String = IO.Path.Combine(dataDir, "Processed", P.FileNameBase & ".d60")
             ' Raw data is converted only when the processed file is missing. If the file still
-            ' does not exist afterwards, FileInfo.Length throws and the previous plots stay in
-            ' place.
+            ' does not exist afterwards, FileInfo.Length throws and the Catch clears the plots.
             If Not IO.File.Exists(fn) Then
                 If String.IsNullOrEmpty(selectedJSONFile) Then Return
                 DCraw2apr(dataDir, selectedJSONFile)
@@ -202,7 +204,12 @@ Public Class TimeSeriesView
 
             plotWaveforms()
         Catch ex As Exception
-
+            ' Nothing of an earlier file stays on view; the box tells why.
+            curIcmd = 0
+            maxIcmd = 0
+            clearwaveform()
+            setCmdLabel()
+            rtbox_fileinfo.AppendText(vbNewLine & ex.Message)
         End Try
 
     End Sub
@@ -225,7 +232,8 @@ Public Class TimeSeriesView
                 setFileListBox(IO.Path.Combine(mainform.Dirstruct.HomeDir, sysListBox.SelectedItem, "DataDC"))
             End If
         Catch ex As Exception
-
+            ' A system without the data folder lists no files.
+            fileListBox.Items.Clear()
         End Try
     End Sub
     Private Sub clearwaveform()

@@ -202,6 +202,13 @@ Public Class colorMap
             rtbox_fileinfo.Clear()
             rtbox_fileinfo.AppendText(ex.ToString)
         End Try
+        ' Equal limits leave the colour scale no range, so the maximum takes the next entry up,
+        ' or the minimum the next one down at the top of the range.
+        If PredefinedValues.iaprmin = PredefinedValues.iaprmax Then
+            If PredefinedValues.iaprmax < PredefinedValues.rhoRange.GetUpperBound(0) Then PredefinedValues.iaprmax += 1 Else PredefinedValues.iaprmin -= 1
+            PredefinedValues.imodmin = PredefinedValues.iaprmin
+            PredefinedValues.imodmax = PredefinedValues.iaprmax
+        End If
 
         ' rhoRange must not be empty; otherwise the indices stay at -1 for these lookups.
         colorAdj.apprMin = PredefinedValues.rhoRange(PredefinedValues.iaprmin)
@@ -280,14 +287,15 @@ Public Class colorMap
     Public Sub readAprj()
         If (File.Exists(selectedAprjFileFull)) Then
             SR = New StreamReader(selectedAprjFileFull)
-            Aprj = Serializer.Deserialize(SR, Aprj.GetType)
-            ' Electrode count is head03_2 + 3 and the level count is head03_1; the inside tests
-            ' and canvas width depend on both.
-            nEl = Aprj.head03_2 + 3
-            maxN = Aprj.head03_1
-            gridAgain = True
-            SR.Close()
-            SR.Dispose()
+            Using SR
+                Aprj = Serializer.Deserialize(SR, Aprj.GetType)
+                ' Electrode count is head03_2 + 3 and the level count is head03_1; the inside tests
+                ' and canvas width depend on both.
+                nEl = Aprj.head03_2 + 3
+                maxN = Aprj.head03_1
+                gridAgain = True
+                SR.Close()
+            End Using
             '
             If Aprj.Rhoamin = 0 Then
                 Call Mainform.findMinMax(Aprj.Rhoa01, Aprj.Rhoamin, Aprj.Rhoamax)
@@ -299,19 +307,22 @@ Public Class colorMap
         End If
         If File.Exists(selectedInvjFileFull) Then
             SR = New StreamReader(selectedInvjFileFull)
-            Invj = Serializer.Deserialize(SR, Invj.GetType)
-            gridAgainM = True
-            SR.Close()
-            SR.Dispose()
+            Using SR
+                Invj = Serializer.Deserialize(SR, Invj.GetType)
+                gridAgainM = True
+                SR.Close()
+            End Using
         End If
     End Sub
     ''' <summary>
     ''' Reads the measurement parameters and derives the aprj and invj names from FileNameBase,
-    ''' always under dataDir\Processed. Any error is swallowed, so on a failed read the previous
-    ''' names and parameters stay in effect.
+    ''' always under dataDir\Processed. Any error is swallowed; on a failed read the names are
+    ''' empty, so no section of an earlier file is drawn for this one.
     ''' </summary>
     Public Sub readJson()
         Try
+            selectedAprjFile = "" : selectedAprjFileFull = ""
+            selectedInvjFile = "" : selectedInvjFileFull = ""
             ' A name with a directory separator is used as a full path; a bare name is taken
             ' relative to dataDir.
             If selectedJSONFile.Contains(Path.DirectorySeparatorChar) Or selectedJSONFile.Contains(Path.AltDirectorySeparatorChar) Then
@@ -320,17 +331,18 @@ Public Class colorMap
                 selectedJSONFileFull = Path.Combine(dataDir, selectedJSONFile)
             End If
             SR = New StreamReader(selectedJSONFileFull)
-            Serializer = New Newtonsoft.Json.JsonSerializer()
-            P = Serializer.Deserialize(SR, P.GetType)
-            selectedAprjFile = P.FileNameBase & ".aprj"
-            selectedAprjFileFull = Path.Combine(dataDir, "Processed", P.FileNameBase & ".aprj")
-            selectedInvjFile = P.FileNameBase & ".invj"
-            selectedInvjFileFull = Path.Combine(dataDir, "Processed", P.FileNameBase & ".invj")
-            Debug.WriteLine("readJson(): selected Aprj file : " & selectedAprjFileFull)
-            Debug.WriteLine("readJson(): selected invj file : " & selectedInvjFileFull)
+            Using SR
+                Serializer = New Newtonsoft.Json.JsonSerializer()
+                P = Serializer.Deserialize(SR, P.GetType)
+                selectedAprjFile = P.FileNameBase & ".aprj"
+                selectedAprjFileFull = Path.Combine(dataDir, "Processed", P.FileNameBase & ".aprj")
+                selectedInvjFile = P.FileNameBase & ".invj"
+                selectedInvjFileFull = Path.Combine(dataDir, "Processed", P.FileNameBase & ".invj")
+                Debug.WriteLine("readJson(): selected Aprj file : " & selectedAprjFileFull)
+                Debug.WriteLine("readJson(): selected invj file : " & selectedInvjFileFull)
 
-            SR.Close()
-            SR.Dispose()
+                SR.Close()
+            End Using
             rtbox_fileinfo.Clear()
             ' dataDir must contain cRho; otherwise Substring gets -1 and the Catch ends the method
             ' before the info lines are written.
@@ -426,7 +438,18 @@ Public Class colorMap
                      ' -p adds the elris folder to Octave's load path; invert.m then receives the
                      ' elris folder, the Processed folder and the bare aprj name as arguments.
                      myProcess.StartInfo.Arguments = " -p """ & f & """ """ & m & """ """ & f & """ """ & d & """ """ & selectedAprjFile & """"
-                     myProcess.Start()
+                     Try
+                         myProcess.Start()
+                     Catch ex As Exception
+                         ' Octave could not be started: the log shows why, and the button is
+                         ' usable again.
+                         Call appendRtbText.Invoke(rtbox_inversion, ex.Message)
+                         Inversion.Invoke(Sub()
+                                              Inversion.Text = "Inversion"
+                                              Inversion.Enabled = True
+                                          End Sub)
+                         Return
+                     End Try
                      If Not shellExe Then
                          ' Asynchronous reads must start after Start, and both handlers must be
                          ' attached before they start.
@@ -476,8 +499,10 @@ Public Class colorMap
         Else
             myProcess.StartInfo.FileName = "/usr/bin/octave-cli"
         End If
+        ' Only standard output is read here, so standard error is not redirected; an unread pipe
+        ' would fill and block Octave.
         myProcess.StartInfo.RedirectStandardOutput = True
-        myProcess.StartInfo.RedirectStandardError = True
+        myProcess.StartInfo.RedirectStandardError = False
         myProcess.StartInfo.UseShellExecute = False
         myProcess.StartInfo.CreateNoWindow = True
         myProcess.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
@@ -519,6 +544,8 @@ Public Class colorMap
                 setFileListBox(Path.Combine(Mainform.Dirstruct.HomeDir, sysListBox.SelectedItem, "DataDC"))
             End If
         Catch ex As Exception
+            ' A system without the data folder lists no files.
+            fileListBox_.Items.Clear()
         End Try
     End Sub
     '
@@ -1109,6 +1136,7 @@ Public Class colorMap
                         Dim rect As New Rectangle(cX, cY, gridWidth, gridHeight)
                         Dim Br As New Drawing.SolidBrush(col1)
                         gr.FillRectangle(Br, rect)
+                        ColorPen.Dispose() : Br.Dispose()
                     End If
                     i += 1
                 Next
@@ -1133,6 +1161,7 @@ Public Class colorMap
                         Dim rect As New Rectangle(cX, cY, gridWidth, gridHeight)
                         Dim Br As New Drawing.SolidBrush(col1)
                         gr.FillRectangle(Br, rect)
+                        ColorPen.Dispose() : Br.Dispose()
                     End If
                     i += 1
                 Next

@@ -1,3 +1,5 @@
+Imports Newtonsoft.Json.Linq
+
 Public Class MeasureTests
     ''' <summary>Values of the log's "@C n @Ra : ..." line for current electrode n.</summary>
     Private Function Rhoa(f As Global.cRho.Mainform, n As Integer) As Double()
@@ -57,6 +59,15 @@ Public Class MeasureTests
         File.Delete(aprj)
         Station.Click(Station.Part(Of Button)(cm, "ReCalApp"))
         Assert.True(File.Exists(aprj))
+        ' data whose least and greatest values are nearest one colour step still get a scale
+        Dim section = JObject.Parse(File.ReadAllText(aprj))
+        section("Rhoamin") = 95
+        section("Rhoamax") = 105
+        File.WriteAllText(aprj, section.ToString())
+        cm.SetSelectedJsonFile(cm.fileListBox_.SelectedItem)
+        Station.Pump()
+        Assert.NotEqual(cm.tb_rhomin.Text, cm.tb_rhomax.Text)
+        Assert.True(ColouredPixels(cm.pictureBox) > 1000)
 
         ' after a restart, Inversion with no json chosen does nothing and stays usable; with the
         ' json chosen it runs again
@@ -89,6 +100,11 @@ Public Class MeasureTests
         Assert.Equal("TX = 2 / 25", label.Text)
         Station.Click(Station.Part(Of Button)(f.ViewTS, "mM"))
         Assert.Equal("TX = 1 / 25", label.Text)
+        ' a listed json that cannot be read leaves nothing of the last one on view
+        f.ViewTS.fileListBox.Items.Add("gone.json")
+        f.ViewTS.fileListBox.SelectedItem = "gone.json"
+        Station.Pump()
+        Assert.Equal("TX = 0 / 0", label.Text)
     End Sub
 
     Private Function ColouredPixels(c As Control) As Integer
