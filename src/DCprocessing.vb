@@ -151,7 +151,7 @@ Module DCprocessing
         NexcludeDC = Mainform._basicsetting.NexcludeDC
         ' Samples per 1/60 s window, so each window averages one full 60 Hz cycle and mains hum
         ' cancels. Example: SampleRate 1200 gives 20.
-        nrow = SampleRate / 60
+        nrow = SampleRate / PredefinedValues.powerLineFreq
 
         '---------------------
         Dim NoWin As Integer, i As Integer, j As Integer, K As Integer
@@ -182,8 +182,8 @@ Module DCprocessing
         Dim Idc As Single, Islope As Single, Itl As Single
         Dim DC As Single, Islope1 As Single, Itl1 As Single
 
-        TL = P.OnTime * 60 \ 1000 ' length of pulse in windows
-        TW = P.OffTime * 60 \ 1000 'length of time in windows
+        TL = P.OnTime * PredefinedValues.powerLineFreq \ 1000 ' length of pulse in windows
+        TW = P.OffTime * PredefinedValues.powerLineFreq \ 1000 'length of time in windows
         ' Each pair of entries bounds one on-pulse: entry 2j is its first window and 2j+1 its
         ' last. Both ends are trimmed by NexcludeDC windows, and off-time windows are never
         ' summed. Example: TL = TW = 120 and NexcludeDC = 5 give windows 5 to 114 for pulse 0 and

@@ -13,50 +13,50 @@ Partial Public Class Mainform
         Dim SampleRate As Integer = _basicsetting.SampleRate
         Dim DelayTime As Integer = P.OffTime
         Dim NexcludeDC As Integer = _basicsetting.NexcludeDC
-        Dim RambleNo1 As Integer = D.GetUpperBound(0)
+        Dim LastSampleRow As Integer = D.GetUpperBound(0)
         Dim nCol As Integer = D.GetUpperBound(1)
         ' This is the number of samples per 60 Hz cycle; averaging a whole cycle removes
         ' line-frequency pickup. SampleRate 600 gives 10. The "/" result is rounded when assigned
         ' to Integer.
-        Dim PowerLineFrequency As Integer = SampleRate / 60
+        Dim SamplesPerCycle As Integer = SampleRate / PredefinedValues.powerLineFreq
         ' With 1200 raw rows and 10 samples per cycle, nNewRow = 119. The row count of D should be
-        ' a multiple of PowerLineFrequency so that each cycle reads only existing rows.
-        Dim nNewRow As Integer = (RambleNo1 + 1) / PowerLineFrequency - 1
-        Dim NewRambleSet(nNewRow, nCol) As Single
-        Dim KeepSign As Single
+        ' a multiple of SamplesPerCycle so that each cycle reads only existing rows.
+        Dim nNewRow As Integer = (LastSampleRow + 1) / SamplesPerCycle - 1
+        Dim CycleMeanSet(nNewRow, nCol) As Single
+        Dim CurrentSlope As Single
         Dim CurrentSensorCenter As Single = _basicsetting.CurrentSensorCenterV
         If D Is Nothing Then Exit Sub
         If (_basicsetting.CurrentSensingPolarity = 0) Then
-            KeepSign = 1
+            CurrentSlope = 1
         ElseIf (_basicsetting.CurrentSensingPolarity = 1) Then
-            KeepSign = _basicsetting.v2cSlope
+            CurrentSlope = _basicsetting.v2cSlope
         End If
 
         For iRow As Integer = 0 To nNewRow
-            For iStartRow As Integer = iRow * PowerLineFrequency To (iRow + 1) * PowerLineFrequency - 1
+            For iStartRow As Integer = iRow * SamplesPerCycle To (iRow + 1) * SamplesPerCycle - 1
                 For iCol As Integer = 0 To nCol
-                    NewRambleSet(iRow, iCol) += D(iStartRow, iCol)
+                    CycleMeanSet(iRow, iCol) += D(iStartRow, iCol)
                 Next
             Next
             For iCol As Integer = 0 To nCol
-                NewRambleSet(iRow, iCol) /= PowerLineFrequency
+                CycleMeanSet(iRow, iCol) /= SamplesPerCycle
             Next
         Next
         ' Only the current column is converted: it is divided by v2cSlope and then
         ' CurrentSensorCenter is subtracted. The step is skipped for slope 1 and center 0, where
         ' it would change nothing.
         If _basicsetting.CurrentSensingPolarity = 1 Then
-            If KeepSign <> 1 Or CurrentSensorCenter <> 0 Then
+            If CurrentSlope <> 1 Or CurrentSensorCenter <> 0 Then
                 For iRow As Integer = 0 To nNewRow
                     For iCol As Integer = nCol To nCol
-                        NewRambleSet(iRow, iCol) = NewRambleSet(iRow, iCol) / KeepSign - CurrentSensorCenter
+                        CycleMeanSet(iRow, iCol) = CycleMeanSet(iRow, iCol) / CurrentSlope - CurrentSensorCenter
                     Next
                 Next
             End If
         End If
         ' On and off times in ms become whole 60 Hz cycles, so 250 ms gives 15 and 100 ms gives 6.
-        Dim TimeOn As Integer = P.OnTime * 60 \ 1000
-        Dim TimeOff As Integer = P.OffTime * 60 \ 1000
+        Dim TimeOn As Integer = P.OnTime * PredefinedValues.powerLineFreq \ 1000
+        Dim TimeOff As Integer = P.OffTime * PredefinedValues.powerLineFreq \ 1000
         ' There are eight boundaries per stack, the start and end of four on windows. Every window
         ' must fall within 0..nNewRow.
         Dim SampleNo(P.NoStack * 8 - 1) As Integer 'first cycle, on, off, on, off, second, on, off, on,off... 
@@ -103,17 +103,17 @@ Partial Public Class Mainform
                 ' below.
                 CurrentStack += 1
                 For iCol As Integer = 1 To nCol - 2
-                    Contactpoint(iCol - 1) += Sign(iPN Mod 4) * NewRambleSet(iNOn, iCol)
+                    Contactpoint(iCol - 1) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, iCol)
                 Next
                 ' With polarity 0, voltage and current are added without the window sign. With
                 ' polarity 1, they are rectified like the potential channels.
                 If _basicsetting.CurrentSensingPolarity = 0 Then
                     For iCol2 As Integer = nCol - 1 To nCol
-                        Contactpoint(iCol2 - 1) += NewRambleSet(iNOn, iCol2)
+                        Contactpoint(iCol2 - 1) += CycleMeanSet(iNOn, iCol2)
                     Next
                 ElseIf _basicsetting.CurrentSensingPolarity = 1 Then
-                    Contactpoint(nCol - 2) += Sign(iPN Mod 4) * NewRambleSet(iNOn, nCol - 1)
-                    Contactpoint(nCol - 1) += Sign(iPN Mod 4) * NewRambleSet(iNOn, nCol) 'the last sample is empty
+                    Contactpoint(nCol - 2) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, nCol - 1)
+                    Contactpoint(nCol - 1) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, nCol) 'the last sample is empty
                 End If
             Next
         Next
@@ -124,13 +124,13 @@ Partial Public Class Mainform
             Dim FromSample As Double = P.OffTime * SampleRate / 1000
             ' The offset is the mean raw current over the final off period, skipping 10 samples at
             ' each end. With OffTime 250 ms and SampleRate 600, FromSample = 150, so rows
-            ' RambleNo1-139 to RambleNo1-10 are averaged, which is 130 samples. FromSample must
+            ' LastSampleRow-139 to LastSampleRow-10 are averaged, which is 130 samples. FromSample must
             ' exceed 20, or the count is zero or negative.
-            Dim ToSample As Double = RambleNo1 - FromSample + 11
-            For iRow As Integer = ToSample To RambleNo1 - 10
+            Dim ToSample As Double = LastSampleRow - FromSample + 11
+            For iRow As Integer = ToSample To LastSampleRow - 10
                 PredefinedValues.current_offset += D(iRow, nCol)
             Next
-            PredefinedValues.current_offset = PredefinedValues.current_offset / (RambleNo1 - 10 - ToSample + 1)
+            PredefinedValues.current_offset = PredefinedValues.current_offset / (LastSampleRow - 10 - ToSample + 1)
             appendrtbtext(Me.LogBox, "current_offset = " & PredefinedValues.current_offset.ToString("N4"))
         End If
         Dim ContactVoltage As Single = Contactpoint(nCol - 2) / CurrentStack
@@ -317,42 +317,42 @@ Partial Public Class Mainform
         Dim SampleRate As Integer = _basicsetting.SampleRate
         Dim DelayTime As Integer = P.OffTime
         Dim NexcludeDC As Integer = _basicsetting.NexcludeDC
-        Dim RambleNo1 As Integer = D.GetUpperBound(0)
+        Dim LastSampleRow As Integer = D.GetUpperBound(0)
         Dim nCol As Integer = D.GetUpperBound(1)
         ' SampleRate 600 gives 10 samples per cycle, and D should hold a whole number of cycles.
-        Dim PowerLineFrequency As Integer = SampleRate / 60
-        Dim nNewRow As Integer = (RambleNo1 + 1) / PowerLineFrequency - 1
-        Dim NewRambleSet(nNewRow, nCol) As Single
-        Dim KeepSign As Single
+        Dim SamplesPerCycle As Integer = SampleRate / PredefinedValues.powerLineFreq
+        Dim nNewRow As Integer = (LastSampleRow + 1) / SamplesPerCycle - 1
+        Dim CycleMeanSet(nNewRow, nCol) As Single
+        Dim CurrentSlope As Single
         Dim CurrentSensorCenter As Single = _basicsetting.CurrentSensorCenterV
         If D Is Nothing Then Exit Sub
         If (_basicsetting.CurrentSensingPolarity = 0) Then
-            KeepSign = 1
+            CurrentSlope = 1
         ElseIf (_basicsetting.CurrentSensingPolarity = 1) Then
-            KeepSign = _basicsetting.v2cSlope
+            CurrentSlope = _basicsetting.v2cSlope
         End If
 
         For iRow As Integer = 0 To nNewRow
-            For iStartRow As Integer = iRow * PowerLineFrequency To (iRow + 1) * PowerLineFrequency - 1
+            For iStartRow As Integer = iRow * SamplesPerCycle To (iRow + 1) * SamplesPerCycle - 1
                 For iCol As Integer = 0 To nCol
-                    NewRambleSet(iRow, iCol) += D(iStartRow, iCol)
+                    CycleMeanSet(iRow, iCol) += D(iStartRow, iCol)
                 Next
             Next
             For iCol As Integer = 0 To nCol
-                NewRambleSet(iRow, iCol) /= PowerLineFrequency
+                CycleMeanSet(iRow, iCol) /= SamplesPerCycle
             Next
         Next
         If _basicsetting.CurrentSensingPolarity = 1 Then
-            If KeepSign <> 1 Or CurrentSensorCenter <> 0 Then
+            If CurrentSlope <> 1 Or CurrentSensorCenter <> 0 Then
                 For iRow As Integer = 0 To nNewRow
                     For iCol As Integer = nCol To nCol
-                        NewRambleSet(iRow, iCol) = NewRambleSet(iRow, iCol) / KeepSign - CurrentSensorCenter
+                        CycleMeanSet(iRow, iCol) = CycleMeanSet(iRow, iCol) / CurrentSlope - CurrentSensorCenter
                     Next
                 Next
             End If
         End If
-        Dim TimeOn As Integer = P.OnTime * 60 \ 1000
-        Dim TimeOff As Integer = P.OffTime * 60 \ 1000
+        Dim TimeOn As Integer = P.OnTime * PredefinedValues.powerLineFreq \ 1000
+        Dim TimeOff As Integer = P.OffTime * PredefinedValues.powerLineFreq \ 1000
         Dim SampleNo(P.NoStack * 8 - 1) As Integer 'first cycle, on, off, on, off, second, on, off, on,off... 
         Dim NSamples As Integer = 0
         If P.OnTime = 50 Then
@@ -389,15 +389,15 @@ Partial Public Class Mainform
             For iNOn As Integer = NstartOn To NendOn
                 CurrentStack += 1
                 For iCol As Integer = 1 To nCol - 2
-                    Contactpoint(iCol - 1) += Sign(iPN Mod 4) * NewRambleSet(iNOn, iCol)
+                    Contactpoint(iCol - 1) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, iCol)
                 Next
                 If _basicsetting.CurrentSensingPolarity = 0 Then
                     For iCol2 As Integer = nCol - 1 To nCol
-                        Contactpoint(iCol2 - 1) += NewRambleSet(iNOn, iCol2)
+                        Contactpoint(iCol2 - 1) += CycleMeanSet(iNOn, iCol2)
                     Next
                 ElseIf _basicsetting.CurrentSensingPolarity = 1 Then
-                    Contactpoint(nCol - 2) += Sign(iPN Mod 4) * NewRambleSet(iNOn, nCol - 1)
-                    Contactpoint(nCol - 1) += Sign(iPN Mod 4) * NewRambleSet(iNOn, nCol) 'the last sample is empty
+                    Contactpoint(nCol - 2) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, nCol - 1)
+                    Contactpoint(nCol - 1) += Sign(iPN Mod 4) * CycleMeanSet(iNOn, nCol) 'the last sample is empty
                 End If
             Next
         Next
@@ -407,11 +407,11 @@ Partial Public Class Mainform
             Dim FromSample As Double = P.OffTime * SampleRate / 1000
             ' This averages the raw current over the last off period minus 10 samples at each end.
             ' OffTime*SampleRate/1000 must exceed 20.
-            Dim ToSample As Double = RambleNo1 - FromSample + 11
-            For iRow As Integer = ToSample To RambleNo1 - 10
+            Dim ToSample As Double = LastSampleRow - FromSample + 11
+            For iRow As Integer = ToSample To LastSampleRow - 10
                 PredefinedValues.current_offset += D(iRow, nCol)
             Next
-            PredefinedValues.current_offset = PredefinedValues.current_offset / (RambleNo1 - 10 - ToSample + 1)
+            PredefinedValues.current_offset = PredefinedValues.current_offset / (LastSampleRow - 10 - ToSample + 1)
             appendrtbtext(Me.LogBox, "current_offset = " & PredefinedValues.current_offset.ToString("N4"))
         End If
         Dim ContactVoltage As Single = Contactpoint(nCol - 2) / CurrentStack

@@ -199,7 +199,7 @@ Partial Class Mainform
         Me.Label41 = New System.Windows.Forms.Label()
         Me.Label33 = New System.Windows.Forms.Label()
         Me.Lab_incValm_3 = New System.Windows.Forms.Label()
-        Me.Btm_p5m_3 = New System.Windows.Forms.Button()
+        Me.Btn_p5m_3 = New System.Windows.Forms.Button()
         Me.Btn_p1m_3 = New System.Windows.Forms.Button()
         Me.Btn_m1m_3 = New System.Windows.Forms.Button()
         Me.Btn_m5m_3 = New System.Windows.Forms.Button()
@@ -2181,7 +2181,7 @@ Partial Class Mainform
         Me.TabSP.Controls.Add(Me.Label41)
         Me.TabSP.Controls.Add(Me.Label33)
         Me.TabSP.Controls.Add(Me.Lab_incValm_3)
-        Me.TabSP.Controls.Add(Me.Btm_p5m_3)
+        Me.TabSP.Controls.Add(Me.Btn_p5m_3)
         Me.TabSP.Controls.Add(Me.Btn_p1m_3)
         Me.TabSP.Controls.Add(Me.Btn_m1m_3)
         Me.TabSP.Controls.Add(Me.Btn_m5m_3)
@@ -2351,16 +2351,16 @@ Partial Class Mainform
         Me.Lab_incValm_3.TabIndex = 76
         Me.Lab_incValm_3.Text = "0"
         '
-        'Btm_p5m_3
+        'Btn_p5m_3
         '
-        Me.Btm_p5m_3.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
-        Me.Btm_p5m_3.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer))
-        Me.Btm_p5m_3.Location = New System.Drawing.Point(456, 311)
-        Me.Btm_p5m_3.Name = "Btm_p5m_3"
-        Me.Btm_p5m_3.Size = New System.Drawing.Size(72, 43)
-        Me.Btm_p5m_3.TabIndex = 75
-        Me.Btm_p5m_3.Text = "+5"
-        Me.Btm_p5m_3.UseVisualStyleBackColor = False
+        Me.Btn_p5m_3.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Btn_p5m_3.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Btn_p5m_3.Location = New System.Drawing.Point(456, 311)
+        Me.Btn_p5m_3.Name = "Btn_p5m_3"
+        Me.Btn_p5m_3.Size = New System.Drawing.Size(72, 43)
+        Me.Btn_p5m_3.TabIndex = 75
+        Me.Btn_p5m_3.Text = "+5"
+        Me.Btn_p5m_3.UseVisualStyleBackColor = False
         '
         'Btn_p1m_3
         '
@@ -2872,7 +2872,7 @@ Partial Class Mainform
     Friend WithEvents Btn_m5m_2 As System.Windows.Forms.Button
     Friend WithEvents Label33 As System.Windows.Forms.Label
     Friend WithEvents Lab_incValm_3 As System.Windows.Forms.Label
-    Friend WithEvents Btm_p5m_3 As System.Windows.Forms.Button
+    Friend WithEvents Btn_p5m_3 As System.Windows.Forms.Button
     Friend WithEvents Btn_p1m_3 As System.Windows.Forms.Button
     Friend WithEvents Btn_m1m_3 As System.Windows.Forms.Button
     Friend WithEvents Btn_m5m_3 As System.Windows.Forms.Button

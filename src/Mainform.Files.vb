@@ -11,10 +11,6 @@ Partial Public Class Mainform
         TESTElwatcher As System.IO.FileSystemWatcher,
         TESTADCwatcher As System.IO.FileSystemWatcher
 
-#Region "Measurement instruments"
-
-#End Region
-
     'Data files for the inversion will be:
     'Rhoa01 -> APR file for DIPRO (R file too)
 #End Region
@@ -24,7 +20,7 @@ Partial Public Class Mainform
     Private Sub Btn_incdec_Click(sender As Object, e As EventArgs) Handles _
         Btn_m5m.Click, Btn_m1m.Click, Btn_p1m.Click, Btn_p5m.Click,
         Btn_m5s.Click, Btn_m1s.Click, Btn_p1s.Click, Btn_p5s.Click,
-        Btn_m5m_2.Click, Btn_m1m_2.Click, Btn_p1m_2.Click, Btn_p5m_2.Click, Btm_p5m_3.Click, Btn_p1m_3.Click, Btn_m1m_3.Click, Btn_m5m_3.Click
+        Btn_m5m_2.Click, Btn_m1m_2.Click, Btn_p1m_2.Click, Btn_p5m_2.Click, Btn_p5m_3.Click, Btn_p1m_3.Click, Btn_m1m_3.Click, Btn_m5m_3.Click
 
         Dim sendingButton As Button = CType(sender, Button)
         Dim BtnName = sendingButton.Name
@@ -338,8 +334,8 @@ Partial Public Class Mainform
                 Dirstruct.HomeDir = System.Windows.Forms.Application.ExecutablePath.Substring(0, System.Windows.Forms.Application.ExecutablePath.LastIndexOf(PredefinedValues.ExeDir))
             End If
             ' Backslashes become slashes and the drive colon is dropped for the /cygdrive form.
-            Dim esInCygwin As String = Dirstruct.HomeDir.Replace(System.IO.Path.DirectorySeparatorChar, System.IO.Path.AltDirectorySeparatorChar).Replace(":", "")
-            Dirstruct.RsyncSrcHome = System.IO.Path.Combine("/cygdrive", esInCygwin)
+            Dim homeInCygwin As String = Dirstruct.HomeDir.Replace(System.IO.Path.DirectorySeparatorChar, System.IO.Path.AltDirectorySeparatorChar).Replace(":", "")
+            Dirstruct.RsyncSrcHome = System.IO.Path.Combine("/cygdrive", homeInCygwin)
         End If
         ' Common directories to hold measured data and control parameters
         Dirstruct.ExeDir = Dirstruct.HomeDir & Dirstruct.ExeDir & PredefinedValues.dirdeli

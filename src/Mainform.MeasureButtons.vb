@@ -14,11 +14,6 @@ Imports Microsoft
 Partial Class Mainform
     Inherits Form
 
-    'Multi-task2022
-
-    'Multi-task2023
-
-
     Private Sub btn_monitoringclick(sender As Object, e As EventArgs) Handles Btn_Monitoring.Click
         Dim btn01 As Button = CType(sender, Button)
 

@@ -7,14 +7,6 @@ Partial Public Class Mainform
     Inherits Form
 
 
-#Region "variable definition"
-
-#End Region
-
-#Region "forms"
-
-#End Region
-
 #Region "calculate rho and do averaging on-the-fly"
     ''' <summary>
     ''' Averages NoStack*4 half-cycles of D into one value per column and scales the potentials by
@@ -37,7 +29,7 @@ Partial Public Class Mainform
         Dim nRows = D.GetUpperBound(0)
         Dim nCols = D.GetUpperBound(1)
         ' "/" yields a Double that rounds on conversion, so 1000 / 60 becomes 17.
-        Dim DCducx As Integer = SampleRate / 60
+        Dim SamplesPerCycle As Integer = SampleRate / PredefinedValues.powerLineFreq
 
         Dim current_slope, current_intercept As Single
         Dim signFactor As New Single
@@ -81,12 +73,12 @@ Partial Public Class Mainform
 
         For j = 0 To P.NoStack * 4 - 1
 
-            ' The on-window of each half-cycle is trimmed by nExcludeDCTime * DCducx samples at
+            ' The on-window of each half-cycle is trimmed by nExcludeDCTime * SamplesPerCycle samples at
             ' both ends. Example: 1000 Hz, 100 ms on and off gives DCperiod 200, DConperiod 100,
             ' trim 17, rows 17..82 and cntN 66. IP trims 170 per end, so it needs more than 340
             ' on-samples.
-            Dim i_bgn = DCperiod * j + nExcludeDCTime * DCducx
-            Dim i_end = i_bgn + DConperiod - 1 - nExcludeDCTime * DCducx * 2
+            Dim i_bgn = DCperiod * j + nExcludeDCTime * SamplesPerCycle
+            Dim i_end = i_bgn + DConperiod - 1 - nExcludeDCTime * SamplesPerCycle * 2
 
             Dim cntN = i_end - i_bgn + 1
             For i = i_bgn To i_end

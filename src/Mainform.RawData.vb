@@ -8,18 +8,6 @@ Imports Newtonsoft.Json
 Partial Public Class Mainform
     Inherits Form
 
-#Region "Variable"
-
-#End Region
-
-#Region "Api_Freq_Domain"
-
-#End Region
-
-#Region "moved to Mainform_IP.vb"
-
-#End Region
-
 #Region "Common_Apparent_resistivity_or_IP"
 
     ''' <summary>
@@ -164,15 +152,15 @@ Partial Public Class Mainform
         Dim xtList As List(Of Single) = New List(Of Single)
         Dim MtList As List(Of Single) = New List(Of Single)
 
-        Dim nSampleLegnth As Integer = xt.Length
+        Dim nSampleLength As Integer = xt.Length
         ' zero-based, every 24th sample: 23, 47, 71, ...
-        Dim ArrxTacqt(0 To nSampleLegnth / 24 - 1) As Single ' zero initial
-        Dim ArrMTacqt(0 To nSampleLegnth / 24 - 1) As Single ' zero initial
+        Dim ArrxTacqt(0 To nSampleLength / 24 - 1) As Single ' zero initial
+        Dim ArrMTacqt(0 To nSampleLength / 24 - 1) As Single ' zero initial
 
         ' first filtering
         Dim intIndex As Integer = 0
         Try
-            For i As Integer = 23 To nSampleLegnth - 1 Step 24
+            For i As Integer = 23 To nSampleLength - 1 Step 24
                 ArrxTacqt(intIndex) = xt(i)
                 ArrMTacqt(intIndex) = Mt(i)
                 intIndex += 1
@@ -284,8 +272,7 @@ Partial Public Class Mainform
 
         ' nCol is same in the Mainform
         PredefinedValues.nCol = _basicsetting.nCols
-        Dim siRate As Integer = _basicsetting.SampleRate
-        datalength = (P.OnTime + P.OffTime) * 4 * P.NoStack * siRate / 1000
+        datalength = (P.OnTime + P.OffTime) * 4 * P.NoStack * _basicsetting.SampleRate / 1000
 
         Dim nc As Integer = _basicsetting.nCols
 
@@ -360,7 +347,6 @@ Partial Public Class Mainform
         Dim P As New measureTask.ControlParameter()
         Dim str As StreamReader
         Dim reader As JsonSerializer = New JsonSerializer()
-        Dim siRate As Integer = _basicsetting.SampleRate
 
         ' Without a settings file no processing is done; the skip is logged.
         If String.IsNullOrEmpty(fnJson) Then
@@ -376,7 +362,7 @@ Partial Public Class Mainform
 
         ' nCol is same in the Mainform
         PredefinedValues.nCol = _basicsetting.nCols
-        datalength = CInt((P.OnTime + P.OffTime) * 4 * P.NoStack * siRate / 1000)
+        datalength = CInt((P.OnTime + P.OffTime) * 4 * P.NoStack * _basicsetting.SampleRate / 1000)
 
         Dim nc0 As Integer = _basicsetting.nCols
 
@@ -746,18 +732,6 @@ Partial Public Class Mainform
         End Using
 
     End Sub
-
-#End Region
-
-#Region "Binifle_IO"
-
-#End Region
-
-#Region "Designer"
-
-#End Region
-
-#Region "log"
 
 #End Region
 

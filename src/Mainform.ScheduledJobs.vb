@@ -138,7 +138,7 @@ Partial Public Class Mainform
                 ' so only one is attached at a time. There is no pause after the last subjob or
                 ' for electrode/ADC test runs.
                 AddHandler TimerPause.Elapsed, AddressOf OnTimeEvent
-                elaspsedSeconds = 0
+                elapsedSeconds = 0
                 shouldPause = True
                 TimerPause.Start()
                 While (shouldPause)
@@ -155,11 +155,11 @@ Partial Public Class Mainform
     ''' System.Timers.Timer raises Elapsed on a thread-pool thread, not the UI thread.
     ''' </summary>
     Private Sub OnTimeEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        elaspsedSeconds += 1
-        Debug.WriteLine(String.Format(" Wait 30 seconds : {0}", elaspsedSeconds))
+        elapsedSeconds += 1
+        Debug.WriteLine(String.Format(" Wait 30 seconds : {0}", elapsedSeconds))
 
         ' Thirty ticks of the 1000 ms timer make a pause of about 30 seconds.
-        If elaspsedSeconds >= 30 Then
+        If elapsedSeconds >= IntervalBetweenSubJobs Then
             TimerPause.Stop()
             shouldPause = False
             RemoveHandler TimerPause.Elapsed, AddressOf OnTimeEvent
@@ -452,7 +452,7 @@ Partial Public Class Mainform
 
 #End Region
 
-#Region "startcreen"
+#Region "Start screen"
 
 
     Private Sub Form_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
@@ -649,8 +649,3 @@ Partial Public Class Mainform
 
 End Class
 
-#Region "Tab 1 - monitoring"
-#End Region
-
-#Region "Tab2"
-#End Region

@@ -490,7 +490,6 @@ Partial Public Class Mainform
 
 #End Region
 
-#Region "general class for this phase "
     Public Function SetHM(ByVal D As Date, ByVal H As Integer, ByVal M As Integer)
         ' Seconds are cleared. H and M must be a valid hour and minute, or the Date constructor
         ' throws.
@@ -498,5 +497,4 @@ Partial Public Class Mainform
         Return D
     End Function
 
-#End Region
 End Class

@@ -129,11 +129,11 @@ Partial Public Class Mainform
                 .CreateNoWindow = True
             End With
             rsync.Start()
-            Dim rySyncFinished As Boolean
+            Dim rsyncFinished As Boolean
             ' WaitForExit returns False when the timeout runs out. The process is then killed;
             ' Close in Finally only releases the handle.
-            rySyncFinished = rsync.WaitForExit(timeout_ms)
-            If Not rySyncFinished Then
+            rsyncFinished = rsync.WaitForExit(timeout_ms)
+            If Not rsyncFinished Then
                 appendRtbText(CommLogBox, "rsync Timeout : process is killed : " & DateTime.Now.ToString("yyyyMMdd-HH-mm-ss"))
                 rsync.Kill()
             Else

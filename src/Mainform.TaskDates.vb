@@ -105,22 +105,22 @@ Partial Public Class Mainform
         ' month, "d" for day). Option Compare Text makes these comparisons ignore case.
         Dim btNo As Integer = CInt(btName.Substring(lngth, 1))
 
+        Dim minus As Boolean = False
         Dim month As Boolean = False
-        Dim mnt1d_3m_flag As Boolean = False
         Dim valSign As Integer = 1
         If btName.Substring(lngth - 2, 1) = "m" Then
-            month = True
+            minus = True
         End If
 
         If btName.Substring(lngth - 1, 1) = "m" Then
-            mnt1d_3m_flag = True
+            month = True
         End If
 
-        If month = True Then
+        If minus = True Then
             valSign = -1
         End If
 
-        If mnt1d_3m_flag = True Then
+        If month = True Then
 
             taskDict(btNo).mParam.EndDate = taskDict(btNo).mParam.EndDate.AddMonths(valSign)
             taskDict(btNo + 1).mParam.EndDate = taskDict(btNo + 1).mParam.EndDate.AddMonths(valSign)
@@ -218,22 +218,22 @@ Partial Public Class Mainform
 
         Dim btNo As Integer = CInt(btName.Substring(lngth, 1))
 
+        Dim minus As Boolean = False
         Dim month As Boolean = False
-        Dim mnt1d_3m_flag As Boolean = False
         Dim valSign As Integer = 1
         If btName.Substring(lngth - 2, 1) = "m" Then
-            month = True
+            minus = True
         End If
 
         If btName.Substring(lngth - 1, 1) = "m" Then
-            mnt1d_3m_flag = True
+            month = True
         End If
 
-        If month = True Then
+        If minus = True Then
             valSign = -1
         End If
 
-        If mnt1d_3m_flag = True Then
+        If month = True Then
 
             taskDict(btNo).mParam.StartDate = taskDict(btNo).mParam.StartDate.AddMonths(valSign)
             taskDict(btNo + 1).mParam.StartDate = taskDict(btNo + 1).mParam.StartDate.AddMonths(valSign)

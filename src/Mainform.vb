@@ -102,7 +102,7 @@ Partial Public Class Mainform : Inherits Form
     Private rSyncTimeIP As Integer
     Private WaitUntilJobDone As Boolean
     Private MultiJobDone As Boolean
-    Private elaspsedSeconds As Integer
+    Private elapsedSeconds As Integer
 
     ''' <summary>
     ''' SendMessage is synchronous: it returns only after the target window procedure has handled
