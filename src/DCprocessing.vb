@@ -10,12 +10,11 @@ Module DCprocessing
     ''' </summary>
     ' Raw DCdipole vector
     Sub DCraw2aprOnebyOne(fnData As String, fnJson As String)
-        Dim i As Integer, j As Integer, K As Integer
-        Dim Arraytype As Integer, ArrayNoReadings As Integer, nCol As Integer, nRow As Integer
+        Dim j As Integer
+        Dim nCol As Integer
 
         ' vcon: conversion factor to original Volt nV, uV or mV
 
-        Dim reading As Single()
         Dim P As measureTask.ControlParameter = New measureTask.ControlParameter
         Dim fid1 As IO.StreamReader
         Dim ser As New Newtonsoft.Json.JsonSerializer()
@@ -54,14 +53,12 @@ Module DCprocessing
 
     Sub DCraw2apr(fnJson As String)
         Dim i As Integer, j As Integer, K As Integer
-        Dim Arraytype As Integer, ArrayNoReadings As Integer, nCol As Integer, nRow As Integer
+        Dim nCol As Integer
 
-        Dim reading As Single()
         Dim P As measureTask.ControlParameter = New measureTask.ControlParameter
         Dim fid1 As IO.StreamReader
         Dim ser As New Newtonsoft.Json.JsonSerializer()
         ' 1. read the data file
-        Dim ElectrodeNo() As Integer
         Dim numpnts As Integer, SampleRate As Integer
         Dim DCdata(,) As Single
         Dim DCdir As String
@@ -175,12 +172,11 @@ Module DCprocessing
         Dim TL As Integer, TW As Integer
         Dim StackBoundary() As Integer
         Dim NB As Integer
-        Dim dummy As Integer
         Dim DCV2() As Single
         Dim NDCstack As Integer, NoDIPdata As Integer
         Dim arraytype As Integer, DCdiv As Integer
-        Dim Idc As Single, Islope As Single, Itl As Single
-        Dim DC As Single, Islope1 As Single, Itl1 As Single
+        Dim Idc As Single
+        Dim DC As Single
 
         TL = P.OnTime * PredefinedValues.powerLineFreq \ 1000 ' length of pulse in windows
         TW = P.OffTime * PredefinedValues.powerLineFreq \ 1000 'length of time in windows
@@ -297,7 +293,6 @@ Module DCprocessing
     Public Sub WriteAprFile(fnjson As String)
 
         'write all opened data in R01 and R11 to .apr file
-        Dim i As Integer, j As Integer, K As Integer
 
         Dim P As measureTask.ControlParameter = New measureTask.ControlParameter
         Dim fid1 As IO.StreamReader
@@ -306,7 +301,6 @@ Module DCprocessing
         P = New measureTask.ControlParameter
         fid1 = New IO.StreamReader(fnjson)
 
-        Dim SiteName = Mainform._basicsetting
         Dim Socn As Object = ser.Deserialize(fid1, P.GetType)
         P = If(Socn Is Nothing, New measureTask.ControlParameter, DirectCast(Socn, measureTask.ControlParameter))
         fid1.Close()
@@ -319,15 +313,13 @@ Module DCprocessing
 
 
         'write all opened data in R01 and R11 to .apr file
-        Dim i As Integer, j As Integer, K As Integer
+        Dim i As Integer, j As Integer
         Dim fname1 As String, fname2 As String
 
         ' DCProcessedDir is joined by concatenation and must end with a path separator.
         fname1 = Mainform.DirStruct.DCProcessedDir & P.FileNameBase & "-x01.apr"
         fname2 = Mainform.DirStruct.DCProcessedDir & P.FileNameBase & "-x11.apr"
         Dim Fid1 As IO.StreamWriter, Fid2 As IO.StreamWriter
-
-        Dim Arraytype = PredefinedValues.arraytypeNoDipro(P.Arraytype)
 
         Dim nD = (P.ElEnd - P.ElStart) \ P.ElInc + 1
         ' K1 is the position of the first electrode and K2 the spacing. Example: ElStart 3 and

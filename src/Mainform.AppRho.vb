@@ -11,7 +11,6 @@ Partial Public Class Mainform
     Private Sub _calAppRhoIP(ByRef Rhoa01(,) As Single, ByRef Rhoa11(,) As Single, ByRef R01(,) As Single, ByRef R11(,) As Single, ByRef P As measureTask.ControlParameter, ByRef ElNo() As Integer, ByRef D(,) As Single, Ra01 As List(Of Pointvalue), Ra11 As List(Of Pointvalue), ByRef M(,,,) As Single)
         PredefinedValues.nCol = _basicsetting.nCols
         Dim SampleRate As Integer = _basicsetting.SampleRate
-        Dim DelayTime As Integer = P.OffTime
         Dim NexcludeDC As Integer = _basicsetting.NexcludeDC
         Dim LastSampleRow As Integer = D.GetUpperBound(0)
         Dim nCol As Integer = D.GetUpperBound(1)
@@ -315,7 +314,6 @@ Partial Public Class Mainform
     Private Sub calAppRho(ByRef Rhoa01(,) As Single, ByRef Rhoa11(,) As Single, ByRef R01(,) As Single, ByRef R11(,) As Single, ByRef P As measureTask.ControlParameter, ByRef ElNo() As Integer, ByRef D(,) As Single, Ra01 As List(Of Pointvalue), Ra11 As List(Of Pointvalue))
         PredefinedValues.nCol = _basicsetting.nCols
         Dim SampleRate As Integer = _basicsetting.SampleRate
-        Dim DelayTime As Integer = P.OffTime
         Dim NexcludeDC As Integer = _basicsetting.NexcludeDC
         Dim LastSampleRow As Integer = D.GetUpperBound(0)
         Dim nCol As Integer = D.GetUpperBound(1)

@@ -24,7 +24,6 @@ Partial Public Class Mainform
 
         Dim sendingButton As Button = CType(sender, Button)
         Dim BtnName = sendingButton.Name
-        Dim BtnNameLen As Integer = BtnName.Length()
         ' Button names need a four-character prefix followed by sign, digit and unit: "m5m" gives
         ' -5 shown on the labels, "p1s" sets incVal to +1 and calls changeCell.
         Dim incdec As String = BtnName.Substring(4, 3)
@@ -171,7 +170,6 @@ Partial Public Class Mainform
     'recording output
     Private Sub recordLogfile(str As String)
         Dim sw As System.IO.StreamWriter
-        Dim fs As System.IO.FileStream = Nothing
         ' Exceptions are swallowed so logging never interrupts the caller.
         Try
             If System.IO.File.Exists(LogFile) Then
@@ -200,7 +198,6 @@ Partial Public Class Mainform
         Dim logName As String = "Log_" & AppStartTime.ToString("yyyyMMdd_HHmm") & ".txt"
         Dim fn As String = Dirstruct.LogDir & logName
         Dim fe As Boolean = System.IO.File.Exists(fn)
-        Dim fs As IO.FileStream = Nothing
         Dim sw As System.IO.StreamWriter
         Try
             If Not fe Then
@@ -373,7 +370,6 @@ Partial Public Class Mainform
         Dim ctrlParam As New measureTask.ControlParameter
         Dim reader As System.IO.StreamReader
         Dim serializer As New JsonSerializer
-        Dim Dmeas As Integer = _basicsetting.SampleRate
         ' An empty name returns with nothing written; Nothing would throw at Equals.
         If fnjson.Equals("") Then Return
 

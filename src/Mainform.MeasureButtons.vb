@@ -71,8 +71,7 @@ Partial Class Mainform
     End Sub
 
     Private Sub btn_stopclick(ByVal sender As Object, ByVal e As EventArgs) Handles Btn_Stop.Click
-        ' MsgBox returns a MsgBoxResult, and it is compared through its Integer value.
-        Dim answer As Integer = CType(MsgBox(" Cancel All Jobs ? ", MsgBoxStyle.OkCancel, "Cancel Jobs"), Integer)
+        Dim answer As MsgBoxResult = MsgBox(" Cancel All Jobs ? ", MsgBoxStyle.OkCancel, "Cancel Jobs")
         If answer = MsgBoxResult.Ok Then
             clearJobs()
         End If
@@ -508,7 +507,7 @@ Partial Class Mainform
             DCwork.mParam.MaxIval = PredefinedValues.maxIvals(DCwork.mParam.MaxI)
 
             Btn_cyclelenDC.Text = PredefinedValues.cyclelenvalsDC(DCwork.mParam.CycleLen).ToString("0.0 sec")
-            DCwork.mParam.CycleLenVal = CType(PredefinedValues.cyclelenvalsDC(DCwork.mParam.CycleLen), Single)
+            DCwork.mParam.CycleLenVal = PredefinedValues.cyclelenvalsDC(DCwork.mParam.CycleLen)
 
             Btn_errorDC.Text = DCwork.mParam.ErrorLimit.ToString("#") & " %"
             Btn_spacingDC.Text = DCwork.mParam.Elspacing.ToString("N1") & " m"
@@ -539,7 +538,7 @@ Partial Class Mainform
             IPwork.mParam.MaxIval = PredefinedValues.maxIvals(IPwork.mParam.MaxI)
 
             Btn_cyclelenDC.Text = PredefinedValues.cyclelenvalsIP(IPwork.mParam.CycleLen).ToString("0.0 sec")
-            IPwork.mParam.CycleLenVal = CType(PredefinedValues.cyclelenvalsIP(IPwork.mParam.CycleLen), Single)
+            IPwork.mParam.CycleLenVal = PredefinedValues.cyclelenvalsIP(IPwork.mParam.CycleLen)
 
             Btn_errorDC.Text = IPwork.mParam.ErrorLimit.ToString("#") & " %"
             Btn_spacingDC.Text = IPwork.mParam.Elspacing.ToString("N1") & " m"

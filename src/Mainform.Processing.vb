@@ -31,13 +31,12 @@ Partial Public Class Mainform
         ' "/" yields a Double that rounds on conversion, so 1000 / 60 becomes 17.
         Dim SamplesPerCycle As Integer = SampleRate / PredefinedValues.powerLineFreq
 
-        Dim current_slope, current_intercept As Single
+        Dim current_intercept As Single
         Dim signFactor As New Single
         current_intercept = _basicsetting.CurrentSensorCenterV
         Dim MW(nCols - 1) As Single
         Dim S(P.NoStack * 4 - 1, nCols - 1) As Single  '注意变量名称冲突,反演用的S和S()是全局变量
 
-        Dim DC_dI_orig, DC_dI As Single
         Dim ipSign() As Integer = {1, -1, -1, 1}
         Dim DCperiod As Integer = (P.OnTime + P.OffTime) * _basicsetting.SampleRate / 1000
         Dim DConperiod As Integer = P.OnTime * _basicsetting.SampleRate / 1000
@@ -303,15 +302,9 @@ Partial Public Class Mainform
     ''' </summary>
     Private Sub IPprocessing(_Ds(,) As Single, ByRef M(,,) As Single, ByRef ElNo() As Integer, ByRef P As measureTask.ControlParameter)
 
-        Dim nRows = _Ds.GetUpperBound(0)
         Dim nCols = _Ds.GetUpperBound(1)
         Dim ndly1 = 80
         Dim nData = ndly1 * 2 * P.NoStack
-
-        Dim timeSource1(nData - 1) As Single
-        Dim V1(nData - 1) As Single
-        Dim timeSource2(nData - 1) As Single
-        Dim V2(nData - 1) As Single
 
         Dim DTime As Single = 1000 / _basicsetting.SampleRate
         ' Segments are sized by OnTime alone, so this routine takes the off-time to equal the
@@ -404,7 +397,7 @@ Partial Public Class Mainform
                 Dim n2 As Integer = (PredefinedValues.ipParam2(PredefinedValues.ipTimeIndex, loops, 1) - time1) / DT
                 For k = n1 To n2 - 1
                     '     sum all the intervals to get the final value
-                    P2(loops, kk - 1) += CSng(total(k))
+                    P2(loops, kk - 1) += total(k)
                 Next
                 ' Iteration always equals loops, so each window gets its own scaling. Windows 0
                 ' and 2 are divided by their length in seconds; windows 0 and 1 are also scaled by
@@ -429,8 +422,6 @@ Partial Public Class Mainform
                 Iteration += 1
             Next
 
-
-            Dim circleNo = False
         Next kk
 
         Dim ist = 2
@@ -611,7 +602,6 @@ Partial Public Class Mainform
                 ' first pass.
                 Dim n_no1 = nstack * PP_Pol * 4
                 Dim begin1 = PP_Pol - 200 + n_no1   '' start of the early decay period
-                Dim begin2 = PP_Pol * 3 - 200 + n_no1 '' start of the late decay period
                 For ndly = begin1 To begin1 + ndly1 - 1
                     V2(nRecs) = _Ds(ndly, col)
 

@@ -274,8 +274,6 @@ Partial Public Class Mainform
         PredefinedValues.nCol = _basicsetting.nCols
         datalength = (P.OnTime + P.OffTime) * 4 * P.NoStack * _basicsetting.SampleRate / 1000
 
-        Dim nc As Integer = _basicsetting.nCols
-
         Dim MaxN As Integer = P.MaxN
         Dim nAlpha As Integer = (P.ElEnd - P.ElStart) \ P.ElInc + 1
         Dim MN_isSet As Integer = nAlpha - PredefinedValues.dataNoN1m(P.Arraytype) - 1
@@ -363,8 +361,6 @@ Partial Public Class Mainform
         ' nCol is same in the Mainform
         PredefinedValues.nCol = _basicsetting.nCols
         datalength = CInt((P.OnTime + P.OffTime) * 4 * P.NoStack * _basicsetting.SampleRate / 1000)
-
-        Dim nc0 As Integer = _basicsetting.nCols
 
         Try
             ' FileInfo.Length throws for a missing file, which lands in the Catch below.
@@ -466,7 +462,6 @@ Partial Public Class Mainform
     Public Function MedianFiltering(inputArray(,) As Single, filterSize As Integer) As Single(,)
         Dim rowCount As Integer = inputArray.GetLength(0)
         Dim colCount As Integer = inputArray.GetLength(1)
-        Dim medianValues(0 To rowCount - 1) As Single
 
         ' Create the window array to hold data for computing the median
         Dim halfFilterSize As Integer = filterSize \ 2
@@ -523,7 +518,6 @@ Partial Public Class Mainform
         For j As Integer = 1 To ncol - 1
             For i As Integer = 0 To nrow - 1
                 Dim sum As Double = 0
-                Dim count As Integer = 0
                 ' For even Nw this spans Nw samples, from i - Nw\2 + 1 to i + Nw\2. For example,
                 ' Nw = 20 covers i-9 to i+10. Near the ends the window is cut short and the
                 ' divisor shrinks to match.
@@ -550,7 +544,6 @@ Partial Public Class Mainform
     Public Function MovingAverageIP(inputArray() As Single, filterSize As Integer) As Single()
         Dim rowCount As Integer = inputArray.GetLength(0)
         Dim smoothedArray(0 To rowCount - 1) As Single
-        Dim window(0 To rowCount - 1) As Single
 
         Dim halfWindowSize As Integer = filterSize \ 2
 

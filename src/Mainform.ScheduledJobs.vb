@@ -26,7 +26,6 @@ Partial Public Class Mainform
         'This is important to clean up resources and delete timer 
         Dim tim As System.Windows.Forms.Timer = CType(sender, System.Windows.Forms.Timer)
         Dim ji As JobItem = CType(tim.Tag, JobItem)
-        Dim s As String = String.Format("ID : {0}, tag : {1}  starts at  ", ji.id, ji.data)
 
         Dim i As Integer = 0
 
@@ -171,7 +170,6 @@ Partial Public Class Mainform
         'This is important to clean up resources and delete timer 
         Dim tim As System.Windows.Forms.Timer = CType(sender, System.Windows.Forms.Timer)
         Dim ji As JobItem = CType(tim.Tag, JobItem)
-        Dim s As String = String.Format("ID : {0}, tag : {1}  starts at  ", ji.id, ji.data)
 
         Dim s1 As String = ""
         If ji.data.Contains("DC") Then
@@ -252,15 +250,10 @@ Partial Public Class Mainform
         ResetStarttime()
         saveWork()
 
-        Dim cc As Integer = 0
-        Dim sss As Integer = 0
-
-        Dim first As Boolean = True
         For Each d1 As DateTime In Jobs.JobStartTime
             ' Every slot gets the same estimated time and the label "Multi".
             Dim jst1 As New Tuple(Of DateTime, Integer, String)(d1, SubJobs.EstTime, "Multi")
             mergedJST.Add(jst1)
-            cc += 1
         Next
 
         OverLapped = False
@@ -418,7 +411,6 @@ Partial Public Class Mainform
         Dim tgap As Long = DateDiff(DateInterval.Minute, DateTime.Now, DCwork.mParam.StartDate)
 
         Dim c As Integer = Date.Compare(Date.Now, DCwork.mParam.StartDate)
-        Dim ee As Boolean = True
         If tgap <= 0 AndAlso c >= 0 Then
 
             ' Moves a start date that is already past to the next interval boundary after now.
@@ -500,7 +492,6 @@ Partial Public Class Mainform
 
         SetPath()
 
-        Dim dd As Date = Today
         Me.Text = mainTitle & "[ Start At " & Date.Now.ToString("yyyy/MM/dd_HH:mm") & "]"
 
         checkDir()
@@ -559,12 +550,6 @@ Partial Public Class Mainform
 
         update_systemList()
 
-        Dim r As Integer = PredefinedValues.ipParam.GetLength(0)
-        Dim c As Integer = PredefinedValues.ipParam.GetLength(1)
-        Dim d As Integer = PredefinedValues.ipParam.GetLength(2)
-        Dim r1 As Integer = PredefinedValues.ipParam.GetUpperBound(0)
-        Dim c1 As Integer = PredefinedValues.ipParam.GetUpperBound(1)
-        Dim d1 As Integer = PredefinedValues.ipParam.GetUpperBound(2)
     End Sub
 
     Private Sub LogFileCreation()
@@ -574,7 +559,6 @@ Partial Public Class Mainform
         LogFile = Dirstruct.LogDir & logfile1
 
         Dim sw As StreamWriter
-        Dim fs1 As FileStream = Nothing
 
         sw = File.CreateText(LogFile)
         sw.WriteLine(LogFile)

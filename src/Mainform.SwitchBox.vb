@@ -348,7 +348,6 @@ Partial Public Class Mainform
         End If
 
         SB.noSB = cP.noSB
-        Dim C As Point = dgv_SB.CurrentCellAddress
         adjustEls()
     End Sub
 

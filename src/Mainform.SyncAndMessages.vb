@@ -164,8 +164,7 @@ Partial Public Class Mainform
         Else
             _exclude = String.Join(" ", "-avzh --include='*/' --exclude='*.dat' -e", _sshWithPort)
         End If
-        Dim temp = String.Join(" ", _exclude, Src, _target)
-        Return (temp)
+        Return String.Join(" ", _exclude, Src, _target)
 
     End Function
 

@@ -347,10 +347,8 @@ Partial Public Class Mainform
 
         Dim bt As Button = sender
         Dim btName As String = bt.Name
-        Dim btText As String = bt.Text
 
         Dim lngth As Integer = btName.Length - 1
-        Dim direct As String = btName(lngth - 2)
         ' The last character of the name converts implicitly to the task number.
         Dim btNo As Integer = btName.Substring(lngth)
         ' In the names btn_interval01 to 03 this character is "l", so all three buttons take Case

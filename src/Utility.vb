@@ -184,7 +184,7 @@ Public Class TimeSeriesView
             nr = CInt((P.OnTime + P.OffTime) * 4 * P.NoStack * mainform._basicsetting.SampleRate / 1000)
             ' Rows per transmission in the .d60 file, one per power-line period. With SampleRate
             ' 1000 and a powerLineFreq of 60, 16000 / (1000 / 60) = 960.
-            nr60 = CInt((nr) / (mainform._basicsetting.SampleRate / PredefinedValues.powerLineFreq))
+            nr60 = CInt(nr / (mainform._basicsetting.SampleRate / PredefinedValues.powerLineFreq))
             nc = mainform._basicsetting.nCols - 1
             Dim fn As String = IO.Path.Combine(dataDir, "Processed", P.FileNameBase & ".d60")
             ' Raw data is converted only when the processed file is missing. If the file still
@@ -217,7 +217,7 @@ Public Class TimeSeriesView
         SetSelectedJsonFile(fileListBox.SelectedItem)
     End Sub
 
-    Private Sub _SelectedSysChanded(sender As Object, e As EventArgs) Handles sysListBox.SelectedValueChanged,
+    Private Sub _SelectedSysChanged(sender As Object, e As EventArgs) Handles sysListBox.SelectedValueChanged,
         rb_viewDC.CheckedChanged, rb_viewDCIP.CheckedChanged
         Try
             rtbox_fileinfo.Clear()
@@ -295,7 +295,7 @@ Public Class TimeSeriesView
             Dim y2(nr60 - 1) As Single
             Dim dt As Single = 1 / PredefinedValues.powerLineFreq
             ' Points are one power-line period apart, starting at dt rather than at zero.
-            Dim x2 = Enumerable.Range(1, (nr60)).Select(Function(n) CSng(n * dt)).ToArray
+            Dim x2 = Enumerable.Range(1, nr60).Select(Function(n) CSng(n * dt)).ToArray
 
             For r As Integer = istartRow To iendRow
                 y2(r - istartRow) = -D(r, nc2)
@@ -309,9 +309,9 @@ Public Class TimeSeriesView
         For nc1 = 0 To nc - 3
             Dim y(nr60 - 1) As Single
             Dim dt As Single = 1 / PredefinedValues.powerLineFreq
-            Dim x = Enumerable.Range(1, (nr60)).Select(Function(n) CSng(n * dt)).ToArray
+            Dim x = Enumerable.Range(1, nr60).Select(Function(n) CSng(n * dt)).ToArray
             For r As Integer = istartRow To iendRow
-                y(r - istartRow) = CSng(D(r, nc1))
+                y(r - istartRow) = D(r, nc1)
             Next
             plotwaveform(x, y, i)
             i += 1
@@ -335,7 +335,7 @@ Public Class TimeSeriesView
                 For r As Integer = 0 To rows - 1
                     For c As Integer = 0 To cols - 1
                         If fs.Position < fs.Length Then
-                            result(r, c) = CSng(readr.ReadSingle())
+                            result(r, c) = readr.ReadSingle()
                         Else
                             result(r, c) = 0
                         End If
@@ -352,7 +352,6 @@ Public Class TimeSeriesView
 
         Dim _butleft As Integer = 20 + scrollablePanel.Width
         Dim butW As Integer = 40
-        Dim labWid As Integer = 90
         With labCmd
             .Text = ""
             .Width = 150

@@ -146,7 +146,7 @@ Public Class colorMap
         For Each sys In Mainform._basicsetting.SystemList
             sysListBox.Items.Add(sys)
         Next
-        ' Selecting the first system fills the file list through _SelectedSysChanded; SystemList
+        ' Selecting the first system fills the file list through _SelectedSysChanged; SystemList
         ' needs at least one entry, or setting SelectedIndex to 0 throws.
         sysListBox.SelectedIndex = 0
     End Sub
@@ -530,7 +530,7 @@ Public Class colorMap
     ''' Switching radio buttons raises CheckedChanged on both, so the list is rebuilt twice. Errors
     ''' such as a missing folder are swallowed here.
     ''' </summary>
-    Private Sub _SelectedSysChanded(sender As Object, e As EventArgs) Handles sysListBox.SelectedValueChanged, rb_viewDCIP.CheckedChanged, rb_viewDC.CheckedChanged
+    Private Sub _SelectedSysChanged(sender As Object, e As EventArgs) Handles sysListBox.SelectedValueChanged, rb_viewDCIP.CheckedChanged, rb_viewDC.CheckedChanged
         Try
             rtbox_fileinfo.Clear()
             If rb_viewDC.Checked Then
@@ -889,7 +889,6 @@ Public Class colorMap
         Dim graypen As New Pen(Color.Gray, 0.75)
         Dim dFont As New Drawing.Font("Arialnarrow", 7)
         Dim dBrush As New SolidBrush(Color.Black)
-        Dim dStringFormat As New StringFormat()
         gr.DrawLine(darkpen, x0, y00, x1, y00)
         gr.DrawLine(darkpen, x0, y01, x1, y01)
         Dim y0a, y1a, y01a, y1a1 As Integer
@@ -946,7 +945,7 @@ Public Class colorMap
     ''' </summary>
     Private Sub drawcbar(ByRef gr As Graphics, ByVal dFont As Drawing.Font, ByVal dBrush As Brush, ByVal iloc As Integer)
         Dim x0, l1, y0, dum As Integer
-        Dim dpen As New Pen(Color.Black, 1), graypen As New Pen(Color.Gray, 0.75)
+        Dim graypen As New Pen(Color.Gray, 0.75)
         x0 = x1 + 20
         l1 = 15
         Dim p, q As Single
@@ -1022,7 +1021,7 @@ Public Class colorMap
     End Sub
     Private Sub drawcbar_old(ByRef gr As Graphics, ByVal dFont As Drawing.Font, ByVal dBrush As Brush, ByVal iloc As Integer)
         Dim x0, l1, y0, dif, dum As Integer
-        Dim dpen As New Pen(Color.Black, 1), graypen As New Pen(Color.Gray, 0.75)
+        Dim graypen As New Pen(Color.Gray, 0.75)
         x0 = x1 + 20
         l1 = 15
         Dim p, q As Single
@@ -1092,8 +1091,6 @@ Public Class colorMap
         End If
         Try
             Dim gr As Graphics = e.Graphics
-            Dim mw As Integer = pictureBox.Width
-            Dim mh As Integer = pictureBox.Height
             ' The model grid uses a wider radius and one more neighbour than the apparent grid.
             Dim gP1 As New GridParam With {.stepV = 0.25, .radius = 1.5, .noNeighbors = 3, .power = 2.0}
             Dim gp2 As New GridParam With {.stepV = 0.25, .radius = 3, .noNeighbors = 4, .power = 2.0}
