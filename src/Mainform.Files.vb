@@ -242,7 +242,7 @@ Partial Public Class Mainform
 
         IPwork.ResetControlParameter()
         json = JsonConvert.SerializeObject(IPwork.cParam, Formatting.Indented)
-        System.IO.File.WriteAllText(Dirstruct.JSONDir & PredefinedValues.IPCOntrolJson, json)
+        System.IO.File.WriteAllText(Dirstruct.JSONDir & PredefinedValues.IPControlJson, json)
 
         json = JsonConvert.SerializeObject(_basicsetting, Formatting.Indented)
         System.IO.File.WriteAllText(Dirstruct.JSONDir & PredefinedValues.Basicjson, json)

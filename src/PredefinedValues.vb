@@ -8,7 +8,7 @@ Public Module PredefinedValues
     Public DCJson As String = "DCwork.json"
     Public IPJson As String = "IPwork.json"
     Public DCControlJson As String = "DCcontrol.json"
-    Public IPCOntrolJson As String = "IPcontrol.json"
+    Public IPControlJson As String = "IPcontrol.json"
     Public sbJson As String = "SwitchBox.json"
     Public JSONDir As String = "JSON"
     Public DCDataDir As String = "DataDC"
