@@ -303,8 +303,6 @@ Partial Public Class Mainform
     Private Sub IPprocessing(_Ds(,) As Single, ByRef M(,,) As Single, ByRef ElNo() As Integer, ByRef P As measureTask.ControlParameter)
 
         Dim nCols = _Ds.GetUpperBound(1)
-        Dim ndly1 = 80
-        Dim nData = ndly1 * 2 * P.NoStack
 
         Dim DTime As Single = 1000 / _basicsetting.SampleRate
         ' Segments are sized by OnTime alone, so this routine takes the off-time to equal the

@@ -130,12 +130,12 @@ Partial Public Class Mainform
                 System.Windows.Forms.Application.DoEvents()
             End While
 
-            'Pause for 30 seconds
+            'Pause for IntervalBetweenSubJobs seconds
             If i < MaxIdx And Not (DCwork.cParam.DoElectrodeTest Or DCwork.cParam.DoADCTest) Then
 
-                ' The handler is added for each pause and removed by OnTimeEvent after 30 ticks,
-                ' so only one is attached at a time. There is no pause after the last subjob or
-                ' for electrode/ADC test runs.
+                ' The handler is added for each pause and removed by OnTimeEvent after
+                ' IntervalBetweenSubJobs ticks, so only one is attached at a time. There is no pause
+                ' after the last subjob or for electrode/ADC test runs.
                 AddHandler TimerPause.Elapsed, AddressOf OnTimeEvent
                 elapsedSeconds = 0
                 shouldPause = True
@@ -155,9 +155,9 @@ Partial Public Class Mainform
     ''' </summary>
     Private Sub OnTimeEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         elapsedSeconds += 1
-        Debug.WriteLine(String.Format(" Wait 30 seconds : {0}", elapsedSeconds))
+        Debug.WriteLine(String.Format(" Wait {0} seconds : {1}", IntervalBetweenSubJobs, elapsedSeconds))
 
-        ' Thirty ticks of the 1000 ms timer make a pause of about 30 seconds.
+        ' IntervalBetweenSubJobs ticks of the 1000 ms timer make a pause of as many seconds.
         If elapsedSeconds >= IntervalBetweenSubJobs Then
             TimerPause.Stop()
             shouldPause = False
@@ -549,7 +549,6 @@ Partial Public Class Mainform
         TabControl.TabPages.Add(TabSysSetting)
 
         update_systemList()
-
     End Sub
 
     Private Sub LogFileCreation()
